@@ -1,0 +1,66 @@
+Option Explicit On
+Option Strict On
+
+Namespace TAPCommon.TAPLib
+''' <summary>
+''' Wraps the Values COM collection; only Count is exposed here.
+''' </summary>
+Friend Class ValuesAdapter
+    Implements IValuesNet, IDisposable
+
+    Private _values As Galtarix.ReleaseLib.Values
+    ''' <summary>
+    ''' When set, this holds IValueNet wrappers that this adapter disposes.
+    ''' </summary>
+    Private m_oArrValues As ArrayList
+
+    Private _disposed as Boolean
+
+    Protected Sub CheckDisposed()
+        If _disposed Then
+            Dim stack As New System.Diagnostics.StackFrame(1, False)
+            Dim strText As String = stack.GetMethod().ReflectedType.Name & "." & stack.GetMethod().Name
+            Throw New ObjectDisposedException(String.Format("Attempt to access method '{0}' after disposed", strText))
+        End If
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Dispose(True)
+        GC.SuppressFinalize(Me)
+    End Sub
+
+    Protected Overridable Sub Dispose(ByVal bDisposing As System.Boolean)
+        If _disposed Then
+            Return
+        End If
+        If bDisposing Then
+            ' Held value wrappers are disposed before the collection they came from is released.
+            ' The list is then cleared so no disposed wrapper stays reachable through it.
+            If Me.m_oArrValues IsNot Nothing Then
+                For Each obj As IValueNet In Me.m_oArrValues
+                    obj.Dispose()
+                Next
+                Me.m_oArrValues.Clear()
+            End If
+            Runtime.InteropServices.Marshal.ReleaseComObject(_values)
+        Else
+            Dim msg As [String] = "Failed to call Dispose() on " & Me.GetType().Name
+            Logger.Log(msg, False, Logger.TraceLevel.Error)
+        End If
+        _disposed = True
+    End Sub
+
+    Public Sub New(ByVal values As Galtarix.ReleaseLib.Values)
+        _values = values
+        ' The list starts as Nothing; Dispose checks for that before walking it.
+        m_oArrValues = Nothing
+    End Sub
+
+    Public ReadOnly Property Count() As Integer Implements IValuesNet.Count
+        Get
+            CheckDisposed()
+            Return _values.Count
+        End Get
+    End Property
+End Class
+End Namespace
