@@ -29,9 +29,9 @@ Friend Class ConnectorFactory
     Public Shared Function GetConnectorByName(ByVal strConnectorName As String) As IConnector
         Dim connectors As List(Of IConnector) = GetConnectors()
         Dim res As IConnector = Nothing
-        For Each connector In connectors
-            If String.Equals(strConnectorName, connector.InternalName) Then
-                res = connector
+        For Each oConnector In connectors
+            If String.Equals(strConnectorName, oConnector.InternalName) Then
+                res = oConnector
                 Exit For
             End If
         Next

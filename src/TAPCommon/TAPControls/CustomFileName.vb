@@ -627,7 +627,7 @@ Namespace TAPCommon.TAPControls
 			End If
 		End Sub
 
-		Friend Property RequiredAttributePrefix() As String
+		Friend Property RequiredAttributePrefix() As String Implements IDestination.RequiredAttributePrefix
 			Get
 				Return _requiredAttributePrefix
 			End Get
@@ -820,82 +820,6 @@ Namespace TAPCommon.TAPControls
 		End Function
 	End Class
 
-End Namespace
-
-Namespace My.Resources
-
-	<System.Diagnostics.DebuggerNonUserCodeAttribute(), _
-	System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "2.0.0.0"), _
-	Microsoft.VisualBasic.HideModuleNameAttribute()> _
-	Friend Module Resources
-
-		Private resourceMan As System.Resources.ResourceManager
-
-		Private resourceCulture As System.Globalization.CultureInfo
-
-		'<summary>
-		'  Returns the cached ResourceManager instance used by this class.
-		'</summary>
-		<System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)> _
-		Friend ReadOnly Property ResourceManager() As System.Resources.ResourceManager
-			Get
-				' The manager is created on first use and reused for every lookup after that.
-				If Object.ReferenceEquals(resourceMan, Nothing) Then
-					Dim temp As System.Resources.ResourceManager = New System.Resources.ResourceManager("Galtarix.TAPCommon.TAPControls.Resources", GetType(Resources).Assembly)
-					resourceMan = temp
-				End If
-				Return resourceMan
-			End Get
-		End Property
-
-		'<summary>
-		'  Overrides the current thread's CurrentUICulture property for all
-		'  resource lookups using this strongly typed resource class.
-		'</summary>
-		<System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)> _
-		Friend Property Culture() As System.Globalization.CultureInfo
-			Get
-				Return resourceCulture
-			End Get
-			Set(ByVal value As System.Globalization.CultureInfo)
-				resourceCulture = value
-			End Set
-		End Property
-	End Module
-End Namespace
-
-Namespace My
-	<Global.System.CodeDom.Compiler.GeneratedCodeAttribute("Microsoft.VisualStudio.Editors.SettingsDesigner.SettingsSingleFileGenerator", "8.0.0.0"), _
-	Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
-	Partial Friend NotInheritable Class MySettings
-		Inherits Global.System.Configuration.ApplicationSettingsBase
-
-		''' <summary>
-		''' Synchronized wraps the shared settings instance so access from several threads is
-		''' serialized.
-		''' </summary>
-		Private Shared defaultInstance As MySettings = CType(Global.System.Configuration.ApplicationSettingsBase.Synchronized(New MySettings), MySettings)
-
-		Public Shared ReadOnly Property [Default]() As MySettings
-			Get
-				Return defaultInstance
-			End Get
-		End Property
-	End Class
-End Namespace
-
-Namespace My
-	<Global.Microsoft.VisualBasic.HideModuleNameAttribute(), _
-	Global.System.Diagnostics.DebuggerNonUserCodeAttribute()> _
-	Friend Module MySettingsProperty
-
-		<Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")> _
-		Friend ReadOnly Property Settings() As Global.Galtarix.My.MySettings
-			Get
-				Return Global.Galtarix.My.MySettings.Default
-			End Get
-		End Property
-	End Module
 End Namespace
 
 Namespace My.Resources

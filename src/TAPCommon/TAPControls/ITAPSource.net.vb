@@ -28,6 +28,8 @@ Interface IDestination
 
     Property Required() As Boolean
 
+    Property RequiredAttributePrefix() As String
+
     Sub Verify(ByVal source As ISource)
 
 End Interface

@@ -32,7 +32,7 @@ Namespace TAPCommon.TAPLib
         ''' Accepts a name or a 1-based position. A key that matches nothing raises
         ''' ArgumentException.
         ''' </summary>
-        Public ReadOnly Property Item(ByVal key As Object) As ReleaseLib.IBatchField
+        Public ReadOnly Property Item(ByVal key As Object) As ReleaseLib.IBatchField Implements IBatchFieldsNet.Item
 
             Get
 

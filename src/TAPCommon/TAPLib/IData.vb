@@ -85,6 +85,7 @@ Namespace TAPCommon.TAPLib
     Interface IIndexFieldsNet
 
         ReadOnly Property Count() As Integer
+        Default ReadOnly Property Item(ByVal key As Object) As IIndexField
 
         ' net additions 
         Function GetEnumerator() As IEnumerator
@@ -94,6 +95,7 @@ Namespace TAPCommon.TAPLib
     Interface IBatchFieldsNet
 
         ReadOnly Property Count() As Integer
+        Default ReadOnly Property Item(ByVal key As Object) As IBatchField
 
         ' net additions 
         Function GetEnumerator() As IEnumerator
@@ -108,6 +110,7 @@ Namespace TAPCommon.TAPLib
         ''' </summary>
         Sub Add(ByVal source As String, ByVal sourceType As KfxLinkSourceType, ByVal destination As String)
         ReadOnly Property Count() As Integer
+        Default ReadOnly Property Item(ByVal key As Object) As ILink
         Function GetEnumerator() As IEnumerator
         Property IsReadOnly() As Integer
         Sub Remove(ByVal key As Object)
@@ -266,11 +269,12 @@ Namespace TAPCommon.TAPLib
     End Interface
 
     ''' <summary>
-    ''' Only Count and GetEnumerator are required. Lookup by key exists only on the mock.
+    ''' Items are found by 1-based position or by destination name.
     ''' </summary>
     Interface IValuesNet
 
         ReadOnly Property Count() As Integer
+        Default ReadOnly Property Item(ByVal key As Object) As IValueNet
 
         Function GetEnumerator() As IEnumerator
 

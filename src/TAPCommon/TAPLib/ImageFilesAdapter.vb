@@ -50,6 +50,11 @@ Friend Class ImageFilesAdapter
     ''' <summary>
     ''' This is an Integer flag taken straight from COM and is not converted to Boolean.
     ''' </summary>
+    Public Sub Add(ByVal Item As Galtarix.ReleaseLib.IImageFile, ByVal Key As String) Implements IImageFilesNet.Add
+        CheckDisposed()
+        _imageFiles.Add(Item, Key)
+    End Sub
+
     Public ReadOnly Property ContainsNonImageFile() As Integer Implements IImageFilesNet.ContainsNonImageFile
         Get
             CheckDisposed()

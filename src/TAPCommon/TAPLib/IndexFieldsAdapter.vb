@@ -54,6 +54,13 @@ Friend Class IndexFieldsAdapter
     ''' Returns the COM enumerator directly. The items it yields are not wrapped, and this class
     ''' does not release them.
     ''' </summary>
+    Default Public ReadOnly Property Item(ByVal key As Object) As Galtarix.ReleaseLib.IIndexField Implements IIndexFieldsNet.Item
+        Get
+            CheckDisposed()
+            Return _indexFields.Item(key)
+        End Get
+    End Property
+
     Public Function GetEnumerator() As System.Collections.IEnumerator Implements IIndexFieldsNet.GetEnumerator
         CheckDisposed()
         Return _indexFields.GetEnumerator

@@ -60,6 +60,13 @@ Friend Class LinksAdapter
         End Get
     End Property
 
+    Default Public ReadOnly Property Item(ByVal key As Object) As Galtarix.ReleaseLib.ILink Implements ILinksNet.Item
+        Get
+            CheckDisposed()
+            Return _links.Item(key)
+        End Get
+    End Property
+
     Public Function GetEnumerator() As System.Collections.IEnumerator Implements ILinksNet.GetEnumerator
         CheckDisposed()
         Return _links.GetEnumerator

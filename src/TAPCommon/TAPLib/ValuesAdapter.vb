@@ -62,5 +62,30 @@ Friend Class ValuesAdapter
             Return _values.Count
         End Get
     End Property
+
+    ''' <summary>
+    ''' Each value handed out is kept, so disposing this adapter disposes every wrapper it
+    ''' handed out.
+    ''' </summary>
+    Default Public ReadOnly Property Item(ByVal key As Object) As IValueNet Implements IValuesNet.Item
+        Get
+            CheckDisposed()
+            If m_oArrValues Is Nothing Then
+                m_oArrValues = New ArrayList()
+            End If
+            Dim oValue As New ValueAdapter(_values.Item(key))
+            m_oArrValues.Add(oValue)
+            Return oValue
+        End Get
+    End Property
+
+    Public Function GetEnumerator() As System.Collections.IEnumerator Implements IValuesNet.GetEnumerator
+        CheckDisposed()
+        Dim oValues As New List(Of IValueNet)
+        For i As Integer = 1 To Count
+            oValues.Add(Item(i))
+        Next
+        Return oValues.GetEnumerator()
+    End Function
 End Class
 End Namespace

@@ -33,7 +33,7 @@ Namespace TAPCommon.TAPLib.Mockup
         ''' Looks up by name or 1-based position. No match raises ArgumentException with "Key" as
         ''' the parameter name.
         ''' </summary>
-        Public ReadOnly Property Item(ByVal key As Object) As ReleaseLib.IIndexField
+        Public ReadOnly Property Item(ByVal key As Object) As ReleaseLib.IIndexField Implements IIndexFieldsNet.Item
 
             Get
 

@@ -39,7 +39,7 @@ Namespace TAPCommon.TAPLib.Mockup
         ''' <summary>
         ''' Throws ArgumentException when the key matches nothing, rather than returning Nothing.
         ''' </summary>
-        Public ReadOnly Property Item(ByVal key As Object) As Galtarix.ReleaseLib.ILink
+        Public ReadOnly Property Item(ByVal key As Object) As Galtarix.ReleaseLib.ILink Implements Galtarix.TAPCommon.TAPLib.ILinksNet.Item
             Get
                 Dim Link As Galtarix.ReleaseLib.ILink = FindByNameOrIndex(key)
                 If (Link Is Nothing) Then

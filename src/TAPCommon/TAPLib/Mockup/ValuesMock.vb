@@ -32,7 +32,7 @@ Friend Class ValuesMock
 
     ' this needs to handle name or index
     ' allow index as number, or long, or ulong, or uint, or ushort, or short
-    Public Default ReadOnly Property Item(ByVal key) As IValueNet
+    Public Default ReadOnly Property Item(ByVal key) As IValueNet Implements IValuesNet.Item
         Get
             Dim ret As IValueNet = FindByNameOrIndex(key)
             If ret Is Nothing Then
