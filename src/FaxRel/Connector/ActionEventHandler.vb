@@ -208,7 +208,7 @@ Namespace FaxRel.Connector
                 Next
                 If bHaveFaxNumberMacro = False Then Return KfxReturnValue.kfxReturnCheckFailed
             Else
-                Dim bHaveFaxFromMacro As Boolean = True
+                Dim bHaveFaxFromMacro As Boolean = False
                 For i As Integer = 1 To m_oSetupDataNet.ILinksNet.Count Step 1
                     Dim olink As ILink = m_oSetupDataNet.ILinksNet.Item(i)
                     If olink.Destination.Equals(FaxDestination.c_IdFaxNumberField) Then

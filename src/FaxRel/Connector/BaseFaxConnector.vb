@@ -265,7 +265,7 @@ Friend MustInherit Class BaseFaxConnector
         Finally
             ' Runs even when DeInitializeFax throws, so the object is always released and the
             ' instance can be initialized again.
-            Marshal.FinalReleaseComObject(m_oFaxInterface)
+            If Marshal.IsComObject(m_oFaxInterface) Then Marshal.FinalReleaseComObject(m_oFaxInterface)
             m_oFaxInterface = Nothing
             m_bFaxInitialized = False
         End Try
@@ -465,7 +465,7 @@ Friend MustInherit Class BaseFaxConnector
             ' Access counts as confirmed when server properties can be fetched with these
             ' credentials. The returned COM object is released at once.
             Dim oServerProperties As IServerProperties = m_oFaxInterface.GetFaxServerProperties(strUserName, strPassword)
-            Marshal.FinalReleaseComObject(oServerProperties)
+            If Marshal.IsComObject(oServerProperties) Then Marshal.FinalReleaseComObject(oServerProperties)
             Return True
         Catch ex As COMException
             Logger.Log(ex, False, Logger.TraceLevel.Error)

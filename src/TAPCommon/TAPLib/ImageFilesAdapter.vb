@@ -35,7 +35,7 @@ Friend Class ImageFilesAdapter
             Return
         End If
         If bDisposing Then
-            Runtime.InteropServices.Marshal.ReleaseComObject(_imageFiles)
+            If Runtime.InteropServices.Marshal.IsComObject(_imageFiles) Then Runtime.InteropServices.Marshal.ReleaseComObject(_imageFiles)
         Else
             Dim msg As [String] = "Failed to call Dispose() on " & Me.GetType().Name
             Logger.Log(msg, False, Logger.TraceLevel.Error)

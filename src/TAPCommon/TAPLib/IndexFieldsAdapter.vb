@@ -31,7 +31,7 @@ Friend Class IndexFieldsAdapter
             Return
         End If
         If bDisposing Then
-            Runtime.InteropServices.Marshal.ReleaseComObject(_indexFields)
+            If Runtime.InteropServices.Marshal.IsComObject(_indexFields) Then Runtime.InteropServices.Marshal.ReleaseComObject(_indexFields)
         Else
             Dim msg As [String] = "Failed to call Dispose() on " & Me.GetType().Name
             Logger.Log(msg, False, Logger.TraceLevel.Error)

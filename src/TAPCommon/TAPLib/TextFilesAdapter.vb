@@ -31,7 +31,7 @@ Friend Class TextFilesAdapter
             Return
         End If
         If bDisposing Then
-            Runtime.InteropServices.Marshal.ReleaseComObject(_textFiles)
+            If Runtime.InteropServices.Marshal.IsComObject(_textFiles) Then Runtime.InteropServices.Marshal.ReleaseComObject(_textFiles)
         Else
             Dim msg As [String] = "Failed to call Dispose() on " & Me.GetType().Name
             Logger.Log(msg, False, Logger.TraceLevel.Error)

@@ -42,7 +42,7 @@ Friend Class ValuesAdapter
                 Next
                 Me.m_oArrValues.Clear()
             End If
-            Runtime.InteropServices.Marshal.ReleaseComObject(_values)
+            If Runtime.InteropServices.Marshal.IsComObject(_values) Then Runtime.InteropServices.Marshal.ReleaseComObject(_values)
         Else
             Dim msg As [String] = "Failed to call Dispose() on " & Me.GetType().Name
             Logger.Log(msg, False, Logger.TraceLevel.Error)

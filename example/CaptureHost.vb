@@ -1,0 +1,75 @@
+Imports System.IO
+Imports Microsoft.Win32
+Imports Galtarix.ReleaseLib
+
+''' <summary>
+''' Plays the capture host: creates the plug-in's scripts by their ProgIds and calls them in the
+''' host's order, on a batch class file and a document file.
+''' </summary>
+Module CaptureHost
+
+    Function Main(ByVal args As String()) As Integer
+        If args.Length < 2 Then
+            Console.WriteLine("usage: CaptureHost setup <batch class file>")
+            Console.WriteLine("       CaptureHost event <batch class file> <action> [data1 [data2]]")
+            Console.WriteLine("       CaptureHost release <batch class file> <document file>")
+            Return 2
+        End If
+        SetRegistryValues()
+        Dim eResult As KfxReturnValue
+        Select Case args(0)
+            Case "setup"
+                Dim oScript As Object = CreateObject("Galtarix.FaxRel.SetupScript")
+                oScript.SetupData = New BatchClassData(args(1))
+                oScript.OpenScript()
+                eResult = oScript.RunUI()
+                oScript.CloseScript()
+            Case "event"
+                Dim oData As New BatchClassData(args(1))
+                Dim oScript As Object = CreateObject("Galtarix.FaxRel.SetupScript")
+                Dim eAction As KfxActionValue = CType([Enum].Parse(GetType(KfxActionValue), args(2)), KfxActionValue)
+                Dim strData1 As String = If(args.Length > 3, args(3), "")
+                Dim strData2 As String = If(args.Length > 4, args(4), "")
+                oScript.SetupData = oData
+                oScript.OpenScript()
+                eResult = oScript.ActionEvent(eAction, strData1, strData2)
+                oScript.CloseScript()
+                ' The host saves the batch class when the event succeeds.
+                If eResult = KfxReturnValue.kfxReturnOK Then oData.Apply()
+            Case "release"
+                Dim oScript As Object = CreateObject("Galtarix.FaxRel.ReleaseScript")
+                oScript.DocumentData = New BatchClassData(args(1), args(2))
+                eResult = oScript.OpenScript()
+                If eResult = KfxReturnValue.KFX_REL_SUCCESS Then
+                    eResult = oScript.ReleaseDoc()
+                    oScript.CloseScript()
+                End If
+            Case Else
+                Console.WriteLine("unknown command: " & args(0))
+                Return 2
+        End Select
+        Console.WriteLine("Result: {0} ({1})", eResult, CInt(eResult))
+        Return CInt(eResult)
+    End Function
+
+    ''' <summary>
+    ''' Points the registry values that the connectors read at folders and files on this machine,
+    ''' in a registry store of the example's own.
+    ''' </summary>
+    Private Sub SetRegistryValues()
+        Dim strStore As String = Path.Combine(Path.GetTempPath(), "galtarix-capture", "registry")
+        Directory.CreateDirectory(strStore)
+        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", strStore)
+        Dim strPlugIn As String = GetType(Galtarix.FaxRel.COM.FaxReleaseScript).Assembly.Location
+        Dim strPlugInFolder As String = Path.GetDirectoryName(strPlugIn)
+        Dim strServer As String = Path.GetFullPath(Path.Combine("example", "fax-server"))
+        Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Galtarix Image Products\Release Scripts\KCEC Fax", "DllPath", strPlugInFolder)
+        Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Galtarix Image Products\Release Scripts\KCEC Fax", "XsltCreateConfig", Path.Combine(strPlugInFolder, "CreateConfig.xslt"))
+        Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\RightFax\Install", "RFServerName", strServer)
+        Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\RightFax\Install", "InstallDir", strPlugInFolder)
+        Registry.SetValue("HKEY_CURRENT_USER\Software\Biscom\FaxComApi\1.0", "FaxServerName", strServer)
+        Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Biscom\FAXCOM Suite for Windows Client\Lan", "BisFMPath", strPlugIn)
+        Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Biscom\FAXCOM Manager", "FaxcomManagerPath", strPlugIn)
+    End Sub
+
+End Module
