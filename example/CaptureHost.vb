@@ -6,7 +6,7 @@ Imports Galtarix.ReleaseLib
 ''' Plays the capture host: creates the plug-in's scripts by their ProgIds and calls them in the
 ''' host's order, on a batch class file and a document file.
 ''' </summary>
-Module CaptureHost
+Public Module CaptureHost
 
     Function Main(ByVal args As String()) As Integer
         If args.Length < 2 Then
