@@ -56,7 +56,7 @@ Public Module CaptureHost
     ''' Points the registry values that the connectors read at folders and files on this machine,
     ''' in a registry store of the example's own.
     ''' </summary>
-    Private Sub SetRegistryValues()
+    Public Sub SetRegistryValues()
         Dim strStore As String = Path.Combine(Path.GetTempPath(), "galtarix-capture", "registry")
         Directory.CreateDirectory(strStore)
         Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", strStore)

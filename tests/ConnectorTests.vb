@@ -1,0 +1,15 @@
+Namespace FaxRel.Connector
+Public Class ConnectorTests
+
+    <Fact>
+    Public Sub EachConnectorPutsThePathIntoItsOwnTemplate()
+        CaptureHost.CaptureHost.SetRegistryValues()
+        For Each oConnector As IConnector In ConnectorFactory.GetConnectors()
+            Dim strConfig As String = oConnector.BuildConfiguration("/srv/fax", "user", "secret")
+            Assert.Contains("<Path>/srv/fax</Path>", strConfig)
+            Assert.Contains("<ServerKind>" & oConnector.ToString() & "</ServerKind>", strConfig)
+        Next
+    End Sub
+
+End Class
+End Namespace
