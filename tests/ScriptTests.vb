@@ -39,6 +39,7 @@ Public Class ScriptTests
     <Fact>
     Public Sub PublishCheckWantsAPathAndAUserNameFromEitherPlace()
         Dim strFile As String = TestHost.CopySample()
+        TestHost.EditSample(strFile, Sub(c) SetUserName(c, ""))
         Assert.Equal(KfxReturnValue.kfxReturnCheckFailed, SendEvent(strFile, KfxActionValue.kfxActionPreSave))
         TestHost.EditSample(strFile, Sub(c) SetUserName(c, "faxuser"))
         Assert.Equal(KfxReturnValue.kfxReturnOK, SendEvent(strFile, KfxActionValue.kfxActionPreSave))
