@@ -107,7 +107,7 @@ Namespace Galtarix.ReleaseLib
             BatchClassName = CStr(oClass.Attribute("Name"))
             DocClassName = CStr(oClass.Attribute("DocumentClass"))
             For Each oField As XElement In oClass.Elements("IndexField")
-                IndexFields.AddItem(New HostItem(CStr(oField.Attribute("Name")), Nothing, If(CStr(oField.Attribute("FolderClass")), "")))
+                IndexFields.AddItem(New HostItem(CStr(oField.Attribute("Name")), Nothing, If(CStr(oField.Attribute("FolderClass")), ""), strFolderField:=If(CStr(oField.Attribute("FolderField")), "")))
             Next
             For Each oField As XElement In oClass.Elements("BatchField")
                 BatchFields.AddItem(New HostItem(CStr(oField.Attribute("Name")), Nothing))

@@ -155,13 +155,15 @@ Namespace Galtarix.ReleaseLib
         Private m_strName As String
         Private m_strValue As String
         Private m_strFolderClass As String
+        Private m_strFolderField As String
         Private m_eSourceType As KfxLinkSourceType
         Private m_strCopiedFileName As String
 
-        Public Sub New(ByVal strName As String, ByVal strValue As String, Optional ByVal strFolderClass As String = "", Optional ByVal eSourceType As KfxLinkSourceType = KfxLinkSourceType.NONE)
+        Public Sub New(ByVal strName As String, ByVal strValue As String, Optional ByVal strFolderClass As String = "", Optional ByVal eSourceType As KfxLinkSourceType = KfxLinkSourceType.NONE, Optional ByVal strFolderField As String = "")
             m_strName = strName
             m_strValue = strValue
             m_strFolderClass = strFolderClass
+            m_strFolderField = strFolderField
             m_eSourceType = eSourceType
         End Sub
 
@@ -183,6 +185,12 @@ Namespace Galtarix.ReleaseLib
         Public ReadOnly Property FolderClassName() As String Implements IIndexField.FolderClassName
             Get
                 Return m_strFolderClass
+            End Get
+        End Property
+
+        Public ReadOnly Property FolderIndexFieldName() As String Implements IIndexField.FolderIndexFieldName
+            Get
+                Return m_strFolderField
             End Get
         End Property
 
@@ -225,6 +233,7 @@ Namespace Galtarix.ReleaseLib
         Private Function InitField(ByVal Name As String, ByVal Type As KfxIndexFieldType, ByVal FieldID As Integer, ByVal bstrFieldTypeName As String, ByVal bstrFieldTypeDescription As String, ByVal nFieldTypeLength As Short, ByVal nFieldTypePrecision As Short, ByVal nFieldTypeScale As Short, ByVal TableName As String, ByVal FolderClassName As String, ByVal FolderIndexFieldName As String) As KfxReturnValue Implements IIndexField._Init
             m_strName = Name
             m_strFolderClass = FolderClassName
+            m_strFolderField = FolderIndexFieldName
             Return KfxReturnValue.KFX_REL_SUCCESS
         End Function
         Private Sub InitBatchField(ByVal Name As String, ByVal Type As KfxIndexFieldType) Implements IBatchField._Init
@@ -246,7 +255,7 @@ Namespace Galtarix.ReleaseLib
                 Return 0
             End Get
         End Property
-        Private ReadOnly Property FieldText() As String Implements IIndexField.FieldTypeDescription, IIndexField.FieldTypeName, IIndexField.FolderIndexFieldName, IIndexField.TableName, IImageFile.NonImageFileExtension
+        Private ReadOnly Property FieldText() As String Implements IIndexField.FieldTypeDescription, IIndexField.FieldTypeName, IIndexField.TableName, IImageFile.NonImageFileExtension
             Get
                 Return String.Empty
             End Get
