@@ -1,5 +1,3 @@
-Imports System.Runtime.InteropServices
-
 Namespace TAPCommon.TAPLib
 ''' <summary>
 ''' Wraps an enumerator over host items and releases it when disposed, if it is a COM object.
