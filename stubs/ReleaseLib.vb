@@ -1,7 +1,6 @@
 ' Stand-in for the capture host's type library (Galtarix.ReleaseLib), which can't be had here.
 ' It declares the host's types that the plug-in calls, and implements them with plain managed
 ' objects that do the host's work on this machine. Not the host's code.
-Imports System.Runtime.InteropServices
 
 Namespace Galtarix.ReleaseLib
 
