@@ -18,8 +18,8 @@ Friend Class BatchFieldsAdapter
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If Not _disposed AndAlso Runtime.InteropServices.Marshal.IsComObject(_batchFields) Then
-            Runtime.InteropServices.Marshal.ReleaseComObject(_batchFields)
+        If Not _disposed Then
+            ComDisposer.Release(_batchFields)
         End If
         _disposed = True
     End Sub

@@ -45,7 +45,7 @@ Friend Class CustomPropertiesAdapter
         If bDisposing Then
             ' After ReleaseComObject, any call through _properties would fail. That is why every
             ' member calls CheckDisposed first.
-            If Runtime.InteropServices.Marshal.IsComObject(_properties) Then Runtime.InteropServices.Marshal.ReleaseComObject(_properties)
+            ComDisposer.Release(_properties)
         Else
             ' With bDisposing False the COM object is not touched, and the missed Dispose is only
             ' logged with the type name.

@@ -35,7 +35,7 @@ Friend Class ImageFilesAdapter
             Return
         End If
         If bDisposing Then
-            If Runtime.InteropServices.Marshal.IsComObject(_imageFiles) Then Runtime.InteropServices.Marshal.ReleaseComObject(_imageFiles)
+            ComDisposer.Release(_imageFiles)
         Else
             Dim msg As [String] = "Failed to call Dispose() on " & Me.GetType().Name
             Logger.Log(msg, False, Logger.TraceLevel.Error)
@@ -47,14 +47,14 @@ Friend Class ImageFilesAdapter
         Me._imageFiles = imageFiles
     End Sub
 
-    ''' <summary>
-    ''' This is an Integer flag taken straight from COM and is not converted to Boolean.
-    ''' </summary>
     Public Sub Add(ByVal Item As Galtarix.ReleaseLib.IImageFile, ByVal Key As String) Implements IImageFilesNet.Add
         CheckDisposed()
         _imageFiles.Add(Item, Key)
     End Sub
 
+    ''' <summary>
+    ''' This is an Integer flag taken straight from COM and is not converted to Boolean.
+    ''' </summary>
     Public ReadOnly Property ContainsNonImageFile() As Integer Implements IImageFilesNet.ContainsNonImageFile
         Get
             CheckDisposed()

@@ -3,8 +3,8 @@ Option Strict On
 
 Namespace TAPCommon.TAPLib
 ''' <summary>
-''' A read-only view over IndexFields: only Count and enumeration are exposed. The COM collection is
-''' released on Dispose.
+''' A read-only view over IndexFields: only Count, Item and enumeration are exposed. The COM
+''' collection is released on Dispose.
 ''' </summary>
 Friend Class IndexFieldsAdapter
     Implements IIndexFieldsNet, IDisposable
@@ -31,7 +31,7 @@ Friend Class IndexFieldsAdapter
             Return
         End If
         If bDisposing Then
-            If Runtime.InteropServices.Marshal.IsComObject(_indexFields) Then Runtime.InteropServices.Marshal.ReleaseComObject(_indexFields)
+            ComDisposer.Release(_indexFields)
         Else
             Dim msg As [String] = "Failed to call Dispose() on " & Me.GetType().Name
             Logger.Log(msg, False, Logger.TraceLevel.Error)
@@ -50,10 +50,6 @@ Friend Class IndexFieldsAdapter
         End Get
     End Property
 
-    ''' <summary>
-    ''' Returns the COM enumerator directly. The items it yields are not wrapped, and this class
-    ''' does not release them.
-    ''' </summary>
     Default Public ReadOnly Property Item(ByVal key As Object) As Galtarix.ReleaseLib.IIndexField Implements IIndexFieldsNet.Item
         Get
             CheckDisposed()
@@ -61,6 +57,10 @@ Friend Class IndexFieldsAdapter
         End Get
     End Property
 
+    ''' <summary>
+    ''' Returns the COM enumerator directly. The items it yields are not wrapped, and this class
+    ''' does not release them.
+    ''' </summary>
     Public Function GetEnumerator() As System.Collections.IEnumerator Implements IIndexFieldsNet.GetEnumerator
         CheckDisposed()
         Return _indexFields.GetEnumerator

@@ -31,7 +31,7 @@ Friend Class LinksAdapter
             Return
         End If
         If bDisposing Then
-            If Runtime.InteropServices.Marshal.IsComObject(_links) Then Runtime.InteropServices.Marshal.ReleaseComObject(_links)
+            ComDisposer.Release(_links)
         Else
             Dim msg As [String] = "Failed to call Dispose() on " & Me.GetType().Name
             Logger.Log(msg, False, Logger.TraceLevel.Error)

@@ -49,7 +49,7 @@ Friend Class ReleaseDataAdapter
             _imageFilesAdapter.Dispose()
             _textFilesAdapter.Dispose()
             _valuesAdapter.Dispose()
-            If Runtime.InteropServices.Marshal.IsComObject(_releaseData) Then Runtime.InteropServices.Marshal.ReleaseComObject(_releaseData)
+            ComDisposer.Release(_releaseData)
         Else
             ' With bDisposing False neither the children nor the COM object are touched; the miss
             ' is only logged.

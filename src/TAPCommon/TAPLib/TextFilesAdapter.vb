@@ -31,7 +31,7 @@ Friend Class TextFilesAdapter
             Return
         End If
         If bDisposing Then
-            If Runtime.InteropServices.Marshal.IsComObject(_textFiles) Then Runtime.InteropServices.Marshal.ReleaseComObject(_textFiles)
+            ComDisposer.Release(_textFiles)
         Else
             Dim msg As [String] = "Failed to call Dispose() on " & Me.GetType().Name
             Logger.Log(msg, False, Logger.TraceLevel.Error)

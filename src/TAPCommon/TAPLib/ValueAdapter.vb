@@ -32,7 +32,7 @@ Friend Class ValueAdapter
             Return
         End If
         If bDisposing Then
-            If Runtime.InteropServices.Marshal.IsComObject(_value) Then Runtime.InteropServices.Marshal.ReleaseComObject(_value)
+            ComDisposer.Release(_value)
         Else
             Dim msg As [String] = "Failed to call Dispose() on " & Me.GetType().Name
             Logger.Log(msg, False, Logger.TraceLevel.Error)

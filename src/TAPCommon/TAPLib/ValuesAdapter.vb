@@ -3,7 +3,7 @@ Option Strict On
 
 Namespace TAPCommon.TAPLib
 ''' <summary>
-''' Wraps the Values COM collection; only Count is exposed here.
+''' Wraps the Values COM collection: Count, Item and enumeration.
 ''' </summary>
 Friend Class ValuesAdapter
     Implements IValuesNet, IDisposable
@@ -42,7 +42,7 @@ Friend Class ValuesAdapter
                 Next
                 Me.m_oArrValues.Clear()
             End If
-            If Runtime.InteropServices.Marshal.IsComObject(_values) Then Runtime.InteropServices.Marshal.ReleaseComObject(_values)
+            ComDisposer.Release(_values)
         Else
             Dim msg As [String] = "Failed to call Dispose() on " & Me.GetType().Name
             Logger.Log(msg, False, Logger.TraceLevel.Error)
