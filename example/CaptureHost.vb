@@ -11,7 +11,7 @@ Public Module CaptureHost
     Function Main(ByVal args As String()) As Integer
         If args.Length < 2 Then
             Console.WriteLine("usage: CaptureHost setup <batch class file>")
-            Console.WriteLine("       CaptureHost event <batch class file> <action> [data1 [data2]]")
+            Console.WriteLine("       CaptureHost event <batch class file> <action> [data1 [data2]] [<action> ...]")
             Console.WriteLine("       CaptureHost release <batch class file> <document file>")
             Return 2
         End If
@@ -27,14 +27,26 @@ Public Module CaptureHost
             Case "event"
                 Dim oData As New BatchClassData(args(1))
                 Dim oScript As Object = CreateObject("Galtarix.FaxRel.SetupScript")
-                Dim eAction As KfxActionValue = CType([Enum].Parse(GetType(KfxActionValue), args(2)), KfxActionValue)
-                Dim strData1 As String = If(args.Length > 3, args(3), "")
-                Dim strData2 As String = If(args.Length > 4, args(4), "")
                 oScript.SetupData = oData
                 oScript.OpenScript()
-                eResult = oScript.ActionEvent(eAction, strData1, strData2)
+                ' The host keeps the script open and sends it each event in turn. An argument that
+                ' names an action starts the next event; the one or two after it are its data.
+                Dim nArg As Integer = 2
+                Do While nArg < args.Length
+                    Dim eAction As KfxActionValue = CType([Enum].Parse(GetType(KfxActionValue), args(nArg)), KfxActionValue)
+                    Dim oEventData As New List(Of String)
+                    nArg += 1
+                    While nArg < args.Length AndAlso Not [Enum].IsDefined(GetType(KfxActionValue), args(nArg))
+                        oEventData.Add(args(nArg))
+                        nArg += 1
+                    End While
+                    oEventData.AddRange({"", ""})
+                    eResult = oScript.ActionEvent(eAction, oEventData(0), oEventData(1))
+                    Console.WriteLine("{0}: {1} ({2})", eAction, eResult, CInt(eResult))
+                    If eResult <> KfxReturnValue.kfxReturnOK Then Exit Do
+                Loop
                 oScript.CloseScript()
-                ' The host saves the batch class when the event succeeds.
+                ' The host saves the batch class when the events succeed.
                 If eResult = KfxReturnValue.kfxReturnOK Then oData.Apply()
             Case "release"
                 Dim oScript As Object = CreateObject("Galtarix.FaxRel.ReleaseScript")

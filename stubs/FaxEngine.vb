@@ -99,10 +99,14 @@ Namespace tna_fax_COMLib
         End Sub
 
         ''' <summary>
-        ''' Writes one record with every field given, beside a copy of the image, into the outbox.
+        ''' Writes one record with every field given, beside a copy of the image, into the outbox. A
+        ''' missing server folder is a server that is not there.
         ''' </summary>
         Private Sub Queue(ByVal strImage As String, ByVal ParamArray arrFields As String())
             RequireStarted()
+            If Not Directory.Exists(m_strServerFolder) Then
+                Throw New COMException("No fax server answers at " & m_strServerFolder, FaxGlobalError.FAXERROR_NO_FAX_SERVER)
+            End If
             Dim arrHeader(3) As Byte
             Using oStream As FileStream = File.OpenRead(strImage)
                 oStream.Read(arrHeader, 0, 4)

@@ -51,7 +51,7 @@ Public Class ReleaseTests
     End Sub
 
     <Fact>
-    Public Sub AnInvalidNumberOrNoPagesFailsTheDocumentWithAHostMessage()
+    Public Sub AnInvalidNumberNoPagesOrAMissingServerFailsTheDocumentWithAHostMessage()
         Dim strFile As String = TestHost.CopySample()
         Dim oDocument As XElement = XElement.Load(TestHost.SampleDocument)
         oDocument.Elements("IndexField").First(Function(f) CStr(f.Attribute("Name")) = "FaxNumber").SetAttributeValue("Value", "call me")
@@ -68,6 +68,10 @@ Public Class ReleaseTests
         Assert.Equal(KfxReturnValue.KFX_REL_INDEX_CONSISTENCY_CHECK_ERR, Release(strFile, strDocument, strOutput))
         Assert.Contains("Host message: " & String.Format(My.Resources.ERROR_UNEXPECTED_ERROR, My.Resources.ERROR_NOPAGE_TO_EXPORT), strOutput)
         Assert.Empty(TestHost.Outbox(strFile))
+        Dim strNoServer As String = TestHost.CopySample(False)
+        Assert.Equal(KfxReturnValue.KFX_REL_INDEX_CONSISTENCY_CHECK_ERR, Release(strNoServer, TestHost.SampleDocument, strOutput))
+        Assert.Contains("Host message: " & String.Format(My.Resources.ERROR_UNEXPECTED_ERROR, "No fax server answers at " & TestHost.ServerFolder(strNoServer)), strOutput)
+        Assert.False(Directory.Exists(TestHost.ServerFolder(strNoServer)))
     End Sub
 
 End Class

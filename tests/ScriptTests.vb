@@ -62,6 +62,24 @@ Public Class ScriptTests
     End Sub
 
     <Fact>
+    Public Sub AFieldChangeOpensSetupOnTheFieldsTabAtTheNextPostLoadUnlessUnloaded()
+        Dim strFile As String = TestHost.CopySample()
+        Dim oDialog As New SetupDialog()
+        Dim bOpened As Boolean = False
+        Assert.Equal(KfxReturnValue.kfxReturnOK, oDialog.RunHost({"event", strFile, "kfxActionFieldDelete", "Customer", "kfxActionPostLoad"},
+                                                                 Sub(f)
+                                                                     Assert.Same(f.ctlTbPgFields, f.ctlTabSetup.SelectedTab)
+                                                                     Assert.True(f.ctlLnkIndexFields.GetRowByID("SUBJECT_FIELD").ContainsFocus)
+                                                                     f.cmdOK.PerformClick()
+                                                                     Assert.False(f.Visible)
+                                                                 End Sub))
+        Assert.Contains("- Region", oDialog.Messages.Single())
+        Dim oClosed As New SetupDialog()
+        Assert.Equal(KfxReturnValue.kfxReturnOK, oClosed.RunHost({"event", strFile, "kfxActionFieldInsert", "Notes", "kfxActionPreUnload", "kfxActionPostLoad"}, Sub(f) bOpened = True))
+        Assert.False(bOpened)
+    End Sub
+
+    <Fact>
     Public Sub UpgradeIsRefused()
         Assert.Equal(KfxReturnValue.kfxReturnIllegalRequest, SendEvent(TestHost.CopySample(), KfxActionValue.kfxActionUpgrade))
     End Sub

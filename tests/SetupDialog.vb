@@ -3,7 +3,7 @@ Imports Galtarix.ReleaseLib
 Imports Galtarix.FaxRel.Connector
 
 ''' <summary>
-''' Opens the setup dialog through the setup script, as the example does, and plays the
+''' Opens the setup dialog through the example, as the README does, and plays the
 ''' administrator: once the dialog is shown it runs the steps on it, and it answers each message
 ''' box with the next of the given answers (OK when none is left), keeping the message's text.
 ''' </summary>
@@ -17,9 +17,16 @@ Friend Class SetupDialog
     Private m_oError As Exception
 
     Public Function Run(ByVal strFile As String, ByVal oSteps As Action(Of SetupForm), ByVal ParamArray arrAnswers As DialogResult()) As KfxReturnValue
+        Return RunHost({"setup", strFile}, oSteps, arrAnswers)
+    End Function
+
+    ''' <summary>
+    ''' Runs the example with the given arguments, playing the administrator on the setup dialog
+    ''' if the command opens one.
+    ''' </summary>
+    Public Function RunHost(ByVal arrArgs As String(), ByVal oSteps As Action(Of SetupForm), ByVal ParamArray arrAnswers As DialogResult()) As KfxReturnValue
         m_oSteps = oSteps
         m_oAnswers = New Queue(Of DialogResult)(arrAnswers)
-        CaptureHost.CaptureHost.SetRegistryValues()
         ' A timer does not tick again while its own handler runs, so message boxes that the steps
         ' open are answered by a second one.
         Dim oTimer As New Timer() With {.Interval = 50}
@@ -28,13 +35,9 @@ Friend Class SetupDialog
         AddHandler oAnswerTimer.Tick, AddressOf AnswerMessageBox
         oTimer.Start()
         oAnswerTimer.Start()
-        Dim oScript As Object = CreateObject("Galtarix.FaxRel.SetupScript")
-        oScript.SetupData = New BatchClassData(strFile)
-        oScript.OpenScript()
-        Dim eResult As KfxReturnValue = oScript.RunUI()
+        Dim eResult As KfxReturnValue = CType(TestHost.RunHost(arrArgs), KfxReturnValue)
         oTimer.Stop()
         oAnswerTimer.Stop()
-        oScript.CloseScript()
         If m_oError IsNot Nothing Then Throw New Exception("A step failed", m_oError)
         Return eResult
     End Function
