@@ -74,18 +74,14 @@ Namespace tna_fax_COMLib
         ''' </summary>
         Public Function GetFaxServerProperties(ByVal strUserName As String, ByVal strPassword As String) As IServerProperties
             RequireStarted()
-            If Not Directory.Exists(m_strServerFolder) Then
-                Dim nCode As Integer
-                Select Case m_strServerKind
-                    Case "RightFax"
-                        nCode = &H2010250D
-                    Case "Biscom FAXCOM"
-                        nCode = &H22F0270E
-                    Case Else
-                        nCode = &H21500206
-                End Select
-                Throw New COMException("No fax server answers at " & m_strServerFolder, nCode)
-            End If
+            Select Case m_strServerKind
+                Case "RightFax"
+                    RequireServerFolder(&H2010250D)
+                Case "Biscom FAXCOM"
+                    RequireServerFolder(&H22F0270E)
+                Case Else
+                    RequireServerFolder(&H21500206)
+            End Select
             Return Me
         End Function
 
@@ -104,9 +100,7 @@ Namespace tna_fax_COMLib
         ''' </summary>
         Private Sub Queue(ByVal strImage As String, ByVal ParamArray arrFields As String())
             RequireStarted()
-            If Not Directory.Exists(m_strServerFolder) Then
-                Throw New COMException("No fax server answers at " & m_strServerFolder, FaxGlobalError.FAXERROR_NO_FAX_SERVER)
-            End If
+            RequireServerFolder(FaxGlobalError.FAXERROR_NO_FAX_SERVER)
             Dim arrHeader(3) As Byte
             Using oStream As FileStream = File.OpenRead(strImage)
                 oStream.Read(arrHeader, 0, 4)
@@ -125,6 +119,13 @@ Namespace tna_fax_COMLib
             Next
             File.Copy(strImage, Path.Combine(strOutbox, strName & ".tif"))
             oRecord.Save(Path.Combine(strOutbox, strName & ".xml"))
+        End Sub
+
+        ''' <summary>
+        ''' Fails with the given code, as an unreachable server does, when the server folder is missing.
+        ''' </summary>
+        Private Sub RequireServerFolder(ByVal nCode As Integer)
+            If Not Directory.Exists(m_strServerFolder) Then Throw New COMException("No fax server answers at " & m_strServerFolder, nCode)
         End Sub
 
         Private Sub RequireStarted()
