@@ -11,5 +11,16 @@ Public Class ConnectorTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub TheConnectorsAreMadeWithoutThePlugInsRegistryKey()
+        CaptureHost.CaptureHost.SetRegistryValues()
+        Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\Galtarix Image Products\Release Scripts\KCEC Fax")
+        Try
+            Assert.Equal(3, ConnectorFactory.GetConnectors().Count)
+        Finally
+            CaptureHost.CaptureHost.SetRegistryValues()
+        End Try
+    End Sub
+
 End Class
 End Namespace

@@ -201,12 +201,15 @@ Friend MustInherit Class BaseFaxConnector
 
     ''' <summary>
     ''' Engine home is the parent of the DllPath folder with a trailing backslash, e.g. DllPath
-    ''' C:\App\bin gives C:\App\. Only a SecurityException is handled, and it leaves the home empty.
+    ''' C:\App\bin gives C:\App\. A SecurityException, or a DllPath that is missing or unreadable,
+    ''' leaves the home empty.
     ''' </summary>
     Protected Sub New()
         Try
             m_strDllPath = GetRegistryValue(cm_strRegKeyPath, cm_strDllPathValue, String.Empty)
             m_strXsltCreateConfig = GetRegistryValue(cm_strRegKeyPath, cm_strXsltCreateConfigValue, String.Empty)
+            m_strTNAHomeDir = String.Empty
+            If String.IsNullOrEmpty(m_strDllPath) Then Return
             If Not m_strDllPath.EndsWith("\") Then
                 m_strDllPath &= "\"
             End If
@@ -238,6 +241,9 @@ Friend MustInherit Class BaseFaxConnector
         Catch ex As COMException
             Logger.Log(ex, False, Logger.TraceLevel.Error)
             WriteToEventLog(ex.ToString(), Me.InternalName, EventLogEntryType.Error)
+            ' The failed object is released, so a retry creates a new one.
+            If Marshal.IsComObject(m_oFaxInterface) Then Marshal.FinalReleaseComObject(m_oFaxInterface)
+            m_oFaxInterface = Nothing
             Throw New InitializeFaxException(Math.Abs(ex.ErrorCode), ex.Message)
         End Try
     End Sub
@@ -251,7 +257,7 @@ Friend MustInherit Class BaseFaxConnector
             If (m_bFaxStarted) Then
                 ShutdownFax()
             End If
-        Catch ex As COMException
+        Catch ex As FacsimileException
             Logger.Log(ex, False, Logger.TraceLevel.Error)
         End Try
 
@@ -267,6 +273,7 @@ Friend MustInherit Class BaseFaxConnector
             ' instance can be initialized again.
             If Marshal.IsComObject(m_oFaxInterface) Then Marshal.FinalReleaseComObject(m_oFaxInterface)
             m_oFaxInterface = Nothing
+            m_bFaxStarted = False
             m_bFaxInitialized = False
         End Try
     End Sub
@@ -371,15 +378,15 @@ Friend MustInherit Class BaseFaxConnector
         Dim dtEnd As Date = dtStart.AddMinutes(cm_nMaxRetriesInterval)
         Dim nCurrentRetry As Integer = 0
         Dim bSuccess As Boolean = True
+        Dim oPending As New ArrayList(oListImages)
         ' The loop runs while this flag is True. It is cleared only after InternalSendFax returns
         ' without error.
         While (bSuccess)
             nCurrentRetry += 1
             Try
                 WriteToEventLog(String.Format("Sending fax with loop #{0}", nCurrentRetry), Me.InternalName)
-                ' A retry passes the full image list again, so images sent before the failure are
-                ' sent again.
-                InternalSendFax(oListImages)
+                ' A retry passes only the images that were not sent before the failure.
+                InternalSendFax(oPending)
                 bSuccess = False
             Catch ex As Exception
                 If TypeOf ex Is RetriableException Then
@@ -477,16 +484,17 @@ Friend MustInherit Class BaseFaxConnector
     End Function
 
     ''' <summary>
-    ''' Each image is sent as a separate fax to the same number with an empty cover page. A Nothing
-    ''' sender number is passed as "".
+    ''' Each image is sent as a separate fax to the same number with an empty cover page, and leaves
+    ''' the list once sent. A Nothing sender number is passed as "".
     ''' </summary>
     Protected Overridable Sub InternalSendFax(ByVal oListImages As IList)
         Dim strCoverPage As String = String.Empty
         Dim strFromFaxNumberField As String = IIf(String.IsNullOrEmpty(FromFaxNumberField), "", FromFaxNumberField)
 
         Try
-            For Each strImage As String In oListImages
+            For Each strImage As String In New ArrayList(oListImages)
                 m_oFaxInterface.SendFaxFromFile(Username, Password, strImage, FaxNumberField, strCoverPage, ToField, strFromFaxNumberField, FromField, SubjectField)
+                oListImages.Remove(strImage)
             Next
 
         Catch ex As COMException

@@ -100,15 +100,15 @@ Friend Class RightFaxConnector
     End Sub
 
     ''' <summary>
-    ''' Each image is sent to the same number in its own call. An error on a later image comes after
-    ''' earlier images were already sent, and a retry from SendFax sends all images again.
+    ''' Each image is sent to the same number in its own call, and leaves the list once sent, so a
+    ''' retry from SendFax after an error on a later image sends only the images not yet sent.
     ''' </summary>
     Protected Overrides Sub InternalSendFax(oListImages As IList)
         Dim Filename As String = String.Empty
 
         ' A Nothing sender number is passed as an empty string.
         Dim strFrom As String = IIf(String.IsNullOrEmpty(FromFaxNumberField), "", FromFaxNumberField)
-        Dim e As IEnumerator = oListImages.GetEnumerator
+        Dim e As IEnumerator = New ArrayList(oListImages).GetEnumerator
         Try
             While e.MoveNext()
                 Dim strImageFile As String = CStr(e.Current)
@@ -128,6 +128,7 @@ Friend Class RightFaxConnector
                     Billing2,
                     DeliveryMode,
                     SecurePassword)
+                oListImages.Remove(strImageFile)
             End While
         Catch COMEx As System.Runtime.InteropServices.COMException
             Logger.Log(COMEx, False, Logger.TraceLevel.Error)
@@ -301,6 +302,7 @@ Friend Class RightFaxConnector
         Dim nEndDate As DateTime = nStartDate.AddMinutes(2)
         Dim nLoopCount As Integer = 0
         Dim needSendFax As Boolean = True
+        Dim oPending As New ArrayList(oListImages)
         While needSendFax
             'First success or exceed the time to wait, stop the loop
             nLoopCount += 1
@@ -309,7 +311,7 @@ Friend Class RightFaxConnector
                                 InternalName,
                                 EventLogEntryType.Information,
                                 "Application")
-                InternalSendFax(oListImages)
+                InternalSendFax(oPending)
                 needSendFax = False
             Catch ex As Exception
                 If TypeOf ex Is RetriableException Then

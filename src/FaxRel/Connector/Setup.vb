@@ -104,8 +104,7 @@ Friend Class Setup
             End Using
         Catch ex As Exception
             lReturn = kfxRel.KfxReturnValue.KFX_REL_ERR_UNEXPECTED_COMPONENT_ERROR
-            Dim unexpectedError As UnexpectedExceptionForm = New UnexpectedExceptionForm(ex)
-            unexpectedError.ShowDialog()
+            UnexpectedExceptionForm.HandleUnexpectedException(ex)
         End Try
 
         Return lReturn

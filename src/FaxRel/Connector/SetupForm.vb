@@ -153,9 +153,10 @@ Partial Friend Class SetupForm
 
         ' Order matters here. Form values are copied into the setup before Verify runs, links are
         ' rebuilt only after both Verify calls pass, and the usage check runs last. A return of
-        ' False means the user should stay on the form.
+        ' False means the user should stay on the form. Result stays False until the usage check
+        ' sets it, so an unexpected error saves nothing.
         Dim message As String = String.Empty
-        Dim result As Boolean = True
+        Dim result As Boolean = False
         Try
             ' Set the Name
             m_oSetup.SetupDataNet.Name = txtName.Text.Trim()
@@ -215,8 +216,8 @@ Partial Friend Class SetupForm
             result = False
             message = String.Format(My.Resources.ERROR_EMPTY_FIELD, ex.OffendingItemName)
         Finally
-            ' A failure without a message comes from VerifyIndexFieldsUsage. The user has already
-            ' answered a dialog there, so nothing more is shown.
+            ' A failure without a message comes from VerifyIndexFieldsUsage, where the user has
+            ' already answered a dialog, or from an unexpected error, which the caller shows.
             If Not result AndAlso Not String.IsNullOrEmpty(message) Then
                 MessageBox.Show(message,
                             My.Resources.COMMON_SHORT_TITLE,
@@ -777,7 +778,7 @@ Partial Friend Class SetupForm
         'Change Current Tab to go to. 
         If Not TypeOf frm.ActiveControl Is TabControl Then
             Dim itemCount As Integer = ctlTabSetup.TabCount
-            Dim changeAbsolute As Integer = 0
+            Dim changeAbsolute As Integer = ctlTabSetup.SelectedIndex
 
             If (eKeyCode = System.Windows.Forms.Keys.Tab) Then
                 ' Ctrl+Tab moves to the next tab and wraps from the last tab to the first.
@@ -883,8 +884,7 @@ Partial Friend Class SetupForm
             Trace.WriteLine(fex.ErrorCode.ToString())
 #End If
         Catch ex As Exception
-            Dim form As UnexpectedExceptionForm = New UnexpectedExceptionForm(ex)
-            form.ShowDialog()
+            UnexpectedExceptionForm.HandleUnexpectedException(ex)
         End Try
 #If DEBUG Then
         Trace.WriteLine("Leaving: SetupForm.SetupForm_FormClosing")
@@ -925,8 +925,7 @@ Partial Friend Class SetupForm
                 End If
             End If
         Catch ex As Exception
-            Dim form As UnexpectedExceptionForm = New UnexpectedExceptionForm(ex)
-            form.ShowDialog()
+            UnexpectedExceptionForm.HandleUnexpectedException(ex)
         End Try
 
     End Sub
@@ -976,8 +975,7 @@ Partial Friend Class SetupForm
                 If m_bFieldsDirty Then m_bFieldsDirty = False
             End If
         Catch ex As Exception
-            Dim form As UnexpectedExceptionForm = New UnexpectedExceptionForm(ex)
-            form.ShowDialog()
+            UnexpectedExceptionForm.HandleUnexpectedException(ex)
 
 
         End Try
