@@ -30,10 +30,18 @@ Public Class TAPLinksTests
     End Sub
 
     <Fact>
-    Public Sub ARequiredRowLeftEmptyFailsVerify()
+    Public Sub ARequiredRowLeftEmptyFailsVerifyAndALinkedRowPasses()
         Dim ex As RequiredAttributeMissingException = Assert.Throws(Of RequiredAttributeMissingException)(Sub() _testTAPLinks.Verify())
         Assert.Equal("ROW_1", ex.OffendingItemID)
         _missingRequired = True
+        _testTAPLinks.GetRowByID("ROW_1").SourceText = "{@Customer}"
+        Assert.True(_testTAPLinks.GetRowByID("ROW_1").Verify())
+    End Sub
+
+    <Fact>
+    Public Sub ShrinkingBelowOneRowKeepsTheRows()
+        _testTAPLinks.Height = 5
+        Assert.Equal(_rowCount, _testTAPLinks.Rows.Count)
     End Sub
 
     <Fact>

@@ -309,6 +309,9 @@ Namespace TAPCommon.TAPControls
 		''' Removes all rows from the table.
 		''' </summary>
 		Private Sub RemoveRow()
+			For nRow As Integer = linksPanel.Controls.Count - 1 To 0 Step -1
+				linksPanel.Controls(nRow).Dispose()
+			Next
 			linksPanel.Controls.Clear()
 		End Sub
 

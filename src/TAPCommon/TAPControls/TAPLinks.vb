@@ -295,7 +295,11 @@ Partial Friend Class TAPLinks
     End Sub
 
     Public Sub RemoveAllRows()
-        ' The next AddRow finds an empty panel, so its row re-measures the row height.
+        ' The next AddRow finds an empty panel, so its row re-measures the row height. The old rows
+        ' are disposed, so their window handles are freed.
+        For nRow As Integer = linksPanel.Controls.Count - 1 To 0 Step -1
+            linksPanel.Controls(nRow).Dispose()
+        Next
         linksPanel.Controls.Clear()
     End Sub
 
@@ -392,8 +396,8 @@ Partial Friend Class TAPLinks
                 linksPanel.Top = sourceHeadingTextBox.Bottom + _VERTICAL_SPACING
                 linksPanel.VerticalScroll.SmallChange = _rowHeight
                 ' A page scroll moves one row less than the visible count, so the last visible row
-                ' stays in view.
-                linksPanel.VerticalScroll.LargeChange = (visibleRows - 1) * _rowHeight
+                ' stays in view, and none when no whole row fits.
+                linksPanel.VerticalScroll.LargeChange = Math.Max(visibleRows - 1, 0) * _rowHeight
             End If
 
             If m_showLegend Then

@@ -65,8 +65,8 @@ Partial Friend Class TAPLinksRow
     End Sub
 
     Public Sub New(ByVal destination As IDestination, ByVal source As ISource, ByVal customFileName As CustomFileName, ByVal isMultiMacroSupport As Boolean)
-        ' This constructor builds its own TAPLinks from the setup data; width, spacing and edit
-        ' length come from customFileName instead.
+        ' This constructor builds its own TAPLinks from the setup data; width, spacing, edit
+        ' length and the required prefix come from customFileName instead.
         _tapLinks = New TAPLinks
         _tapLinks.Init(customFileName.ReleaseSetupData)
         ' This is set before SetWidths in this constructor, so the destination box is hidden from
@@ -79,7 +79,7 @@ Partial Friend Class TAPLinksRow
         Me.Width = customFileName.RowWidth
         _source = source
         _destination = destination
-        _destination.RequiredAttributePrefix = _tapLinks.RequiredAttributePrefix
+        _destination.RequiredAttributePrefix = customFileName.RequiredAttributePrefix
         Me.destinationTextBox.Text = _destination.FormattedDisplayName()
         Me.SourceText = source.Text
         Me.SetSourceTextState(SourceTextBoxState.Read_Only)
@@ -247,7 +247,7 @@ Partial Friend Class TAPLinksRow
 
     Public Function Verify() As Boolean
         _destination.Verify(_source)
-        Return False
+        Return True
     End Function
 
     Friend Sub FinishTextConstantEdit()

@@ -122,7 +122,7 @@ Namespace TAPCommon.TAPLib
               TypeOf Key Is UInteger Or _
               TypeOf Key Is UShort Then
 
-                Dim index As ULong = CULng(Key)
+                Dim index As Decimal = CDec(Key)
 
                 ' Checked before CInt, so large UInteger or ULong keys return Nothing instead of
                 ' overflowing.

@@ -228,10 +228,9 @@ Namespace TAPCommon.TAPLib
                 ' Issue : 672882 - drop the file name
                 ' <CreationDate Date="18-Jan-2008" />
                 '/*************************************************************************************************/   
-                Dim nPos As Integer = tapErrorFilePath.LastIndexOf("\")
-                ' Keeps everything before the last backslash, e.g. "C:\Logs\Release.log" gives
-                ' "C:\Logs".
-                Dim tapErrorDirectory As String = tapErrorFilePath.Substring(0, nPos)
+                ' Keeps the folder of the full path, e.g. "C:\Logs\Release.log" gives "C:\Logs", and
+                ' a bare file name gives the current folder.
+                Dim tapErrorDirectory As String = System.IO.Path.GetDirectoryName(System.IO.Path.GetFullPath(tapErrorFilePath))
 
                 ' Check if the directory exists, if it doesn't attempt to create it.
                 Try

@@ -51,6 +51,7 @@ Friend Class ReleaseSetupDataAdapter
             _customPropertiesAdapter.Dispose()
             _indexFieldsAdapter.Dispose()
             _batchFieldsAdapter.Dispose()
+            _batchVariableNamesAdapter.Dispose()
             _linksAdapter.Dispose()
         Else
             Dim msg As [String] = "Failed to call Dispose() on " & Me.GetType().Name
@@ -101,7 +102,7 @@ Friend Class ReleaseSetupDataAdapter
             End If
             _batchFieldsAdapter = New BatchFieldsAdapter(Me._setupData.BatchFields)
             If _batchVariableNamesAdapter IsNot Nothing Then
-                _batchFieldsAdapter.Dispose()
+                _batchVariableNamesAdapter.Dispose()
             End If
             _batchVariableNamesAdapter = New BatchVariableNamesAdapter(Me._setupData.BatchVariableNames)
             If _linksAdapter IsNot Nothing Then

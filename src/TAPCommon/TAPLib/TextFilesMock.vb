@@ -119,7 +119,7 @@ Namespace TAPCommon.TAPLib
             If (TypeOf Key Is String) Then
                 textFile = FindByName(CType(Key, String))
             ElseIf (TypeOf Key Is Integer Or TypeOf Key Is Long Or TypeOf Key Is Short Or TypeOf Key Is ULong Or TypeOf Key Is UInteger Or TypeOf Key Is UShort) Then
-                Dim check As ULong = Key
+                Dim check As Decimal = Key
                 If (check > &H7FFFFFFF) Then Return Nothing
                 Dim index As Integer = Key
                 index -= 1

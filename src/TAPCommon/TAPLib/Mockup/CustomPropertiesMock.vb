@@ -147,7 +147,7 @@ Namespace TAPCommon.TAPLib.Mockup
               TypeOf Key Is UInteger Or _
               TypeOf Key Is UShort Then
 
-                Dim index As ULong = CULng(Key)
+                Dim index As Decimal = CDec(Key)
 
                 If index > Integer.MaxValue Then
 

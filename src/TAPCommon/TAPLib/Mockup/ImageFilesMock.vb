@@ -80,6 +80,10 @@ Namespace TAPCommon.TAPLib.Mockup
                             ' gives "00000001.tif". A name with no backslash is used whole.
                             nFound = strSourceFile.LastIndexOf("\")
                             strDestName = strSourceFile.Substring(nFound + 1, (strSourceFile.Length - nFound - 1))
+                        Else
+                            ' The document ID in hex, padded to eight digits, e.g. ID 26 gives
+                            ' "0000001A.pdf".
+                            strDestName = Hex(ifObj.DocumentID).PadLeft(8, "0"c) & ".pdf"
                         End If
                     ElseIf (_useOriginalFileName = True) Then
 
@@ -172,7 +176,7 @@ Namespace TAPCommon.TAPLib.Mockup
               TypeOf Key Is UInteger Or _
               TypeOf Key Is UShort Then
 
-                Dim index As ULong = CULng(Key)
+                Dim index As Decimal = CDec(Key)
 
                 If index > Integer.MaxValue Then
 

@@ -124,7 +124,7 @@ Namespace TAPCommon.TAPLib.Mockup
               TypeOf Key Is UInteger Or _
               TypeOf Key Is UShort Then
 
-                Dim index As ULong = CULng(Key)
+                Dim index As Decimal = CDec(Key)
 
                 ' Tested before CInt, so large unsigned keys return Nothing instead of
                 ' overflowing.

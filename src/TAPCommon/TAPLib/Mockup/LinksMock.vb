@@ -83,7 +83,7 @@ Namespace TAPCommon.TAPLib.Mockup
             If (TypeOf key Is String) Then
                 value = FindByName(CType(key, String))
             ElseIf (TypeOf key Is Integer Or TypeOf key Is Long Or TypeOf key Is Short Or TypeOf key Is UInt64 Or TypeOf key Is UInteger Or TypeOf key Is UInt16) Then
-                Dim check As ULong = key
+                Dim check As Decimal = key
                 ' Rejects values above Int32.MaxValue before the conversion to Integer below,
                 ' which would otherwise overflow.
                 If (check > &H7FFFFFFF) Then

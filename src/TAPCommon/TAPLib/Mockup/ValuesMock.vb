@@ -71,8 +71,8 @@ Friend Class ValuesMock
         Or TypeOf key Is UInteger _
         Or TypeOf key Is UShort Then
 
-            ' Widened to ULong first so one range test covers every accepted integer type.
-            Dim index As ULong = CType(key, ULong)
+            ' Widened to Decimal first so one range test covers every accepted integer type.
+            Dim index As Decimal = CType(key, Decimal)
             ' sigh max is exclusive for Integer.maxvalue 
             If index > Integer.MaxValue Then
                 Return Nothing
