@@ -49,7 +49,7 @@ Friend MustInherit Class BaseFaxConnector
     Protected m_strXsltCreateConfig As String
     Protected m_bFaxInitialized As Boolean = False
     Protected m_bFaxStarted As Boolean = False
-    Protected m_oKfxUtil As FaxConfigUtil = New FaxConfigUtil()
+    Protected m_oFaxConfigUtil As FaxConfigUtil = New FaxConfigUtil()
 
 #End Region
 
@@ -291,9 +291,7 @@ Friend MustInherit Class BaseFaxConnector
             Throw New FacsimileException("Illegal Fax's state operation: Fax environment has not been started.")
         End If
 
-        Dim bResult As Boolean = TestServer(Path, Username, Password)
-
-        Return bResult
+        Return TestServer(Path, Username, Password)
     End Function
 
     Public Overridable Function Connect(ByVal strFaxServerName As String, ByVal strUsername As String, ByVal strPassword As String) As Boolean Implements IConnector.Connect
@@ -305,10 +303,7 @@ Friend MustInherit Class BaseFaxConnector
             Throw New FacsimileException("Illegal Fax's state operation: Fax environment has not been started.")
         End If
 
-        Dim bResult As Boolean = TestServer(strFaxServerName, strUsername, strPassword)
-
-
-        Return bResult
+        Return TestServer(strFaxServerName, strUsername, strPassword)
     End Function
 
     Public Overridable Sub StartFax() Implements IConnector.StartFax
@@ -395,8 +390,7 @@ Friend MustInherit Class BaseFaxConnector
                     If dtEnd.CompareTo(DateTime.Now) < 0 Or nCurrentRetry > cm_nMaxRetriesCount Then
                         Throw
                     Else
-                        ' Both arguments are the same constant, so the wait is always 200 ms.
-                        Thread.Sleep(Math.Max(cm_nMaxRetriesSleepInterval, cm_nMaxRetriesSleepInterval))
+                        Thread.Sleep(cm_nMaxRetriesSleepInterval)
                     End If
                 Else
                     Throw
@@ -478,8 +472,7 @@ Friend MustInherit Class BaseFaxConnector
             Logger.Log(ex, False, Logger.TraceLevel.Error)
 
             WriteToEventLog(ex.ToString(), Me.InternalName, EventLogEntryType.Error)
-            Dim strMessage As String = ex.Message
-            Throw New FacsimileException(Math.Abs(ex.ErrorCode), strMessage)
+            Throw New FacsimileException(Math.Abs(ex.ErrorCode), ex.Message)
         End Try
     End Function
 
@@ -500,17 +493,15 @@ Friend MustInherit Class BaseFaxConnector
         Catch ex As COMException
             Logger.Log(ex, False, Logger.TraceLevel.Error)
             WriteToEventLog(ex.ToString(), Me.InternalName, EventLogEntryType.Error)
-            Dim nErrorCode As Integer, dwErrorCodeSign As Integer
             ' Codes are compared in positive form, e.g. -2147467259 becomes 2147467259. A case
             ' matches only if its FaxGlobalError value is also positive.
-            nErrorCode = Math.Abs(ex.ErrorCode)
-            dwErrorCodeSign = Math.Abs(ex.ErrorCode)
+            Dim nErrorCode As Integer = Math.Abs(ex.ErrorCode)
             Dim strMessage As String = ex.Message
 
 
             ' Line, busy and locker problems and the listed engine errors are retriable. Missing
             ' or failing servers and converters, bad image format and any other code are not.
-            Select Case dwErrorCodeSign
+            Select Case nErrorCode
                 Case FaxGlobalError.FAXERROR_LINE_NOT_READY, _
                     FaxGlobalError.FAXERROR_NO_DIALTONE, _
                     FaxGlobalError.FAXERROR_BUSY, _
@@ -518,25 +509,25 @@ Friend MustInherit Class BaseFaxConnector
                     FaxGlobalError.FAXERROR_LOCKER_FAILURE, _
                     FaxGlobalError.E_KCS_FATAL_ERROR, _
                     FaxGlobalError.E_KCS_NETWORK_CONVERTER_ERROR
-                    Throw New RetriableException(dwErrorCodeSign, strMessage)
+                    Throw New RetriableException(nErrorCode, strMessage)
 
                 Case FaxGlobalError.FAXERROR_NO_FAX_SERVER, _
                      FaxGlobalError.FAXERROR_FAX_SERVER_FAILURE, _
                      FaxGlobalError.FAXERROR_NO_NETWORK_CONVERTER, _
                      FaxGlobalError.FAXERROR_NETWORK_CONVERTER_FAILURE
-                    Throw New UnRetriableException(dwErrorCodeSign, strMessage)
+                    Throw New UnRetriableException(nErrorCode, strMessage)
 
                 Case FaxGlobalError.INTERFACE_ERROR_RETRYFAX, _
                      FaxGlobalError.LINES_FULL_ERROR, _
                      FaxGlobalError.INTERFACE_ERROR_INTERNAL_ERROR
-                    Throw New RetriableException(dwErrorCodeSign, strMessage)
+                    Throw New RetriableException(nErrorCode, strMessage)
 
                 Case FaxGlobalError.INVALID_TIFF_FORMAT
-                    Logger.Log(strMessage, dwErrorCodeSign, False, Logger.TraceLevel.Error)
-                    Throw New UnRetriableException(dwErrorCodeSign, My.Resources.ERROR_INVALID_TIFF_FORMAT)
+                    Logger.Log(strMessage, nErrorCode, False, Logger.TraceLevel.Error)
+                    Throw New UnRetriableException(nErrorCode, My.Resources.ERROR_INVALID_TIFF_FORMAT)
 
                 Case Else
-                    Throw New UnRetriableException(dwErrorCodeSign, strMessage)
+                    Throw New UnRetriableException(nErrorCode, strMessage)
             End Select
         Catch ex As Exception
             WriteToEventLog(ex.ToString(), Me.InternalName, EventLogEntryType.Error)
@@ -551,10 +542,10 @@ Friend MustInherit Class BaseFaxConnector
     ''' and "#12" are not.
     ''' </summary>
     Protected Overridable Function IsValidFaxNumber(ByVal strNumber As String) As Boolean
-        Dim strAllowedACSII As String = " +-0123456789#"
+        Dim strAllowedASCII As String = " +-0123456789#"
         Dim arrNumber() As Char = strNumber.Trim.ToCharArray()
         For Each chNumber As Char In arrNumber
-            If Not (strAllowedACSII.IndexOf(chNumber) >= 0) Then
+            If Not (strAllowedASCII.IndexOf(chNumber) >= 0) Then
                 Return False
             End If
         Next

@@ -47,8 +47,8 @@ Friend Class BiscomFAXCOMConnector
     End Property
 
     Public Overrides Function BuildConfiguration(ByVal strPath As String, ByVal strUsername As String, ByVal strPassword As String) As String
-        Dim strConfigFileName As String = m_oKfxUtil.CONFIG_BISCOM
-        Dim strConfig = m_oKfxUtil.GetConfig(strConfigFileName)
+        Dim strConfigFileName As String = m_oFaxConfigUtil.CONFIG_BISCOM
+        Dim strConfig = m_oFaxConfigUtil.GetConfig(strConfigFileName)
         If Not String.IsNullOrEmpty(strConfig) Then
             strConfig = strConfig.Replace("<Path>0.0.0.0</Path>", String.Format("<Path>{0}</Path>", strPath))
         End If

@@ -11,14 +11,9 @@ Friend Class ConnectorFactory
     Public Shared Function GetConnectors() As IList(Of IConnector)
         Dim connectors As List(Of IConnector) = New List(Of IConnector)()
 
-        Dim oKFXServerConnector As IConnector = New GaltarixCommunicationServerConnector()
-        connectors.Add(oKFXServerConnector)
-
-        Dim oCaptarisConnector As IConnector = New RightFaxConnector()
-        connectors.Add(oCaptarisConnector)
-
-        Dim ofaxServer As IConnector = New BiscomFAXCOMConnector()
-        connectors.Add(ofaxServer)
+        connectors.Add(New GaltarixCommunicationServerConnector())
+        connectors.Add(New RightFaxConnector())
+        connectors.Add(New BiscomFAXCOMConnector())
 
         Return connectors
     End Function

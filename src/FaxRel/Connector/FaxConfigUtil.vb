@@ -46,7 +46,6 @@ Class FaxConfigUtil
             Try
                 Dim oFileInfo As New FileInfo(oAssembly.Location)
                 strResult = oFileInfo.Directory.FullName
-                oFileInfo = Nothing
             Catch ex As SecurityException
 
             End Try

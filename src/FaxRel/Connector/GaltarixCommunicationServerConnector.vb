@@ -38,8 +38,8 @@ Friend Class GaltarixCommunicationServerConnector
     End Property
 
     Public Overrides Function BuildConfiguration(ByVal strPath As String, ByVal strUsername As String, ByVal strPassword As String) As String
-        Dim strConfig As String = m_oKfxUtil.CONFIG_KCS
-        Dim strValue As String = m_oKfxUtil.GetConfig(strConfig)
+        Dim strConfig As String = m_oFaxConfigUtil.CONFIG_KCS
+        Dim strValue As String = m_oFaxConfigUtil.GetConfig(strConfig)
         If Not String.IsNullOrEmpty(strValue) Then
             strValue = strValue.Replace("<Path>0.0.0.0</Path>", String.Format("<Path>{0}</Path>", strPath))
         End If

@@ -61,8 +61,8 @@ Friend Class RightFaxConnector
     ''' empty template, is returned unchanged.
     ''' </summary>
     Public Overrides Function BuildConfiguration(strPath As String, strUsername As String, strPassword As String) As String
-        Dim strConfigName As String = m_oKfxUtil.CONFIG_CAPTARIS
-        Dim strConfig As String = m_oKfxUtil.GetConfig(strConfigName)
+        Dim strConfigName As String = m_oFaxConfigUtil.CONFIG_CAPTARIS
+        Dim strConfig As String = m_oFaxConfigUtil.GetConfig(strConfigName)
         If Not String.IsNullOrEmpty(strConfig) Then
             strConfig = strConfig.Replace("<Path>0.0.0.0</Path>", String.Format("<Path>{0}</Path>", strPath))
         End If
@@ -75,21 +75,21 @@ Friend Class RightFaxConnector
     ''' RequireClientMissingException, each with its own message.
     ''' </summary>
     Public Overrides Sub VerifyClientInstalled()
-        Dim rfServer As String = GetRegistryValue(
+        Dim rfInstallDir As String = GetRegistryValue(
             "HKEY_LOCAL_MACHINE\SOFTWARE\RightFax\Install",
             "InstallDir",
             String.Empty)
 
-        If String.IsNullOrEmpty(rfServer) Then
+        If String.IsNullOrEmpty(rfInstallDir) Then
             Throw New RequireClientMissingException(My.Resources.ERROR_FAXCOM_CLIENT_MISSING)
         End If
 
         'Now verify the COM client is accessible on the system on which Fax Export is being set up.
         Try
-            Dim oDir As DirectoryInfo = New DirectoryInfo(rfServer)
+            Dim oDir As DirectoryInfo = New DirectoryInfo(rfInstallDir)
             If Not oDir.Exists Then
                 Throw New FileNotFoundException(
-                "Rightfax install directory: " & rfServer & " doesn't exist!"
+                "Rightfax install directory: " & rfInstallDir & " doesn't exist!"
                 )
             Else
                 Return
@@ -104,7 +104,7 @@ Friend Class RightFaxConnector
     ''' retry from SendFax after an error on a later image sends only the images not yet sent.
     ''' </summary>
     Protected Overrides Sub InternalSendFax(oListImages As IList)
-        Dim Filename As String = String.Empty
+        Dim strCoverPage As String = String.Empty
 
         ' A Nothing sender number is passed as an empty string.
         Dim strFrom As String = IIf(String.IsNullOrEmpty(FromFaxNumberField), "", FromFaxNumberField)
@@ -117,7 +117,7 @@ Friend Class RightFaxConnector
                     Password,
                     strImageFile,
                     FaxNumberField,
-                    Filename,
+                    strCoverPage,
                     ToField,
                     strFrom,
                     FromField,
@@ -134,27 +134,26 @@ Friend Class RightFaxConnector
             Logger.Log(COMEx, False, Logger.TraceLevel.Error)
             WriteToEventLog(COMEx.ToString(), InternalName, EventLogEntryType.Error, "Application")
             Dim errorCode As Integer = Math.Abs(COMEx.ErrorCode)
-            Dim errorCode2 As Integer = Math.Abs(COMEx.ErrorCode)
             Dim errorMsg As String = COMEx.Message
 
             ' Retriable codes are retried by SendFax. Every other code fails at once. Code
             ' 20100B01 is reported with the invalid TIFF message.
-            Select Case errorCode2
+            Select Case errorCode
                 Case &H2, &H4, &H5, &H6
-                    Throw New RetriableException(errorCode2, errorMsg)
+                    Throw New RetriableException(errorCode, errorMsg)
                 Case &H1, &H3, &H4, &H7
-                    Throw New UnRetriableException(errorCode2, errorMsg)
+                    Throw New UnRetriableException(errorCode, errorMsg)
                 Case &H21500206
-                    Throw New RetriableException(errorCode2, errorMsg)
+                    Throw New RetriableException(errorCode, errorMsg)
                 Case &H22F0250D
-                    Throw New RetriableException(errorCode2, errorMsg)
+                    Throw New RetriableException(errorCode, errorMsg)
                 Case &H22F0270E
-                    Throw New RetriableException(errorCode2, errorMsg)
+                    Throw New RetriableException(errorCode, errorMsg)
                 Case &H20100B01 'Invalid TIFF file
-                    Logger.Log(errorMsg, errorCode2, False, Logger.TraceLevel.Error)
-                    Throw New UnRetriableException(errorCode2, My.Resources.ERROR_INVALID_TIFF_FORMAT)
+                    Logger.Log(errorMsg, errorCode, False, Logger.TraceLevel.Error)
+                    Throw New UnRetriableException(errorCode, My.Resources.ERROR_INVALID_TIFF_FORMAT)
                 Case Else
-                    Throw New UnRetriableException(errorCode2, errorMsg)
+                    Throw New UnRetriableException(errorCode, errorMsg)
             End Select
         Catch ex As Exception
             WriteToEventLog(ex.ToString(), InternalName, EventLogEntryType.Error, "Application")
@@ -298,8 +297,8 @@ Friend Class RightFaxConnector
         ' is made only while the attempt count is at most 5 and the two minutes since the first
         ' attempt have not passed, so there are at most six attempts. For example, an attempt
         ' failing at 2.5 minutes is rethrown.
-        Dim nStartDate As DateTime = DateTime.Now
-        Dim nEndDate As DateTime = nStartDate.AddMinutes(2)
+        Dim dtStart As DateTime = DateTime.Now
+        Dim dtEnd As DateTime = dtStart.AddMinutes(cm_nMaxRetriesInterval)
         Dim nLoopCount As Integer = 0
         Dim needSendFax As Boolean = True
         Dim oPending As New ArrayList(oListImages)
@@ -315,10 +314,10 @@ Friend Class RightFaxConnector
                 needSendFax = False
             Catch ex As Exception
                 If TypeOf ex Is RetriableException Then
-                    If nEndDate.CompareTo(DateTime.Now) < 0 Or nLoopCount > 5 Then
+                    If dtEnd.CompareTo(DateTime.Now) < 0 Or nLoopCount > cm_nMaxRetriesCount Then
                         Throw
                     Else
-                        Threading.Thread.Sleep(Math.Max(200, 200))
+                        Threading.Thread.Sleep(cm_nMaxRetriesSleepInterval)
                         Continue While
                     End If
                 End If
