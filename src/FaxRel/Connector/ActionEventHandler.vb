@@ -49,7 +49,7 @@ Namespace FaxRel.Connector
             ByRef strData2 As String) _
         As KfxReturnValue
             'Default return value for calls where no return value is expected
-            Dim eReturnValue As KfxReturnValue = CType(0, KfxReturnValue)
+            Dim eReturnValue As KfxReturnValue = KfxReturnValue.KFX_REL_SUCCESS
 
             If (oSetupDataNet Is Nothing) Then
                 Throw New ArgumentException("Null ReleaseSetupData in ActionEvent", "oSetupData")

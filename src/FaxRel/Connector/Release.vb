@@ -36,7 +36,7 @@ Friend Class Release
 
     <CLSCompliant(False)>
     Public Function ReleaseDoc(releaseData As IReleaseDataNet) As kfxRel.KfxReturnValue
-        Dim lReturn As Integer = 0
+        Dim eReturnValue As kfxRel.KfxReturnValue = kfxRel.KfxReturnValue.KFX_REL_SUCCESS
         Dim strNoImagesErrorMessage As String
 
         Try
@@ -64,9 +64,7 @@ Friend Class Release
             m_strReleaseWorkingFolder = CreateReleaseWorkingFolder()
             'MTIFF_G4 format is set as default.
             If CopyDocument() Then
-                Dim strIndexKeyFields As String = String.Empty
-                Dim strBatchKeyFields As String = String.Empty
-                Dim strVarKeyFields As String = String.Empty
+                Dim strFaxNumbers As String = String.Empty
                 Dim strFrom As String = String.Empty
                 Dim strSubject As String = String.Empty
                 Dim strTo As String = String.Empty
@@ -81,28 +79,28 @@ Friend Class Release
                         ' Destinations are compared ordinally and case-sensitively. Only the first
                         ' matching branch is taken. The same value is still added to a macro table
                         ' by source type below.
-                        If String.Equals(FaxDestination.c_IdFaxNumberField, CStr(aValue.Destination)) Then
-                            strIndexKeyFields = CStr(aValue.Value)
+                        If String.Equals(FaxDestination.c_IdFaxNumberField, aValue.Destination) Then
+                            strFaxNumbers = aValue.Value
                         ElseIf String.Equals(FaxDestination.c_IdFaxFromField, aValue.Destination) Then
-                            strFrom = CStr(aValue.Value)
+                            strFrom = aValue.Value
                         ElseIf String.Equals(FaxDestination.c_IdSubjectField, aValue.Destination) Then
-                            strSubject = CStr(aValue.Value)
+                            strSubject = aValue.Value
                         ElseIf String.Equals(FaxDestination.c_IdToField, aValue.Destination) Then
-                            strTo = CStr(aValue.Value)
+                            strTo = aValue.Value
                         ElseIf String.Equals(FaxDestination.c_IdSenderField, aValue.Destination) Then
-                            strSender = CStr(aValue.Value)
-                        ElseIf String.Equals(FaxDestination.c_IdOwnerField, CStr(aValue.Destination)) Then
-                            rightFaxFieldValues.Owner = CStr(aValue.Value)
-                        ElseIf String.Equals(FaxDestination.c_IdBilling1Field, CStr(aValue.Destination)) Then
-                            rightFaxFieldValues.BillingInfo1 = CStr(aValue.Value)
-                        ElseIf String.Equals(FaxDestination.c_IdBilling2Field, CStr(aValue.Destination)) Then
-                            rightFaxFieldValues.BillingInfo2 = CStr(aValue.Value)
-                        ElseIf String.Equals(FaxDestination.c_IdSecurePasswordField, CStr(aValue.Destination)) Then
-                            rightFaxFieldValues.SecurePassword = CStr(aValue.Value)
-                        ElseIf String.Equals(FaxDestination.c_IdDeliveryModeField, CStr(aValue.Destination)) Then
-                            rightFaxFieldValues.DeliveryMode = CStr(aValue.Value)
-                        ElseIf String.Equals(FaxDestination.c_IdCoversheetModeField, CStr(aValue.Destination)) Then
-                            rightFaxFieldValues.CoversheetMode = CStr(aValue.Value)
+                            strSender = aValue.Value
+                        ElseIf String.Equals(FaxDestination.c_IdOwnerField, aValue.Destination) Then
+                            rightFaxFieldValues.Owner = aValue.Value
+                        ElseIf String.Equals(FaxDestination.c_IdBilling1Field, aValue.Destination) Then
+                            rightFaxFieldValues.BillingInfo1 = aValue.Value
+                        ElseIf String.Equals(FaxDestination.c_IdBilling2Field, aValue.Destination) Then
+                            rightFaxFieldValues.BillingInfo2 = aValue.Value
+                        ElseIf String.Equals(FaxDestination.c_IdSecurePasswordField, aValue.Destination) Then
+                            rightFaxFieldValues.SecurePassword = aValue.Value
+                        ElseIf String.Equals(FaxDestination.c_IdDeliveryModeField, aValue.Destination) Then
+                            rightFaxFieldValues.DeliveryMode = aValue.Value
+                        ElseIf String.Equals(FaxDestination.c_IdCoversheetModeField, aValue.Destination) Then
+                            rightFaxFieldValues.CoversheetMode = aValue.Value
                         End If
 
                         ' Hashtable.Add throws ArgumentException when the same Destination occurs
@@ -123,10 +121,10 @@ Friend Class Release
                 ' collected first. Index values are applied first, then batch class values, then
                 ' document class values. A macro text already replaced by an index value is no
                 ' longer seen by the later tables.
-                strIndexKeyFields = ReplaceAllMacroWithValue(strIndexKeyFields,
-                                                             currentIndexKeyValues,
-                                                             currentBatchKeyValues,
-                                                             currentVarKeyValues)
+                strFaxNumbers = ReplaceAllMacroWithValue(strFaxNumbers,
+                                                         currentIndexKeyValues,
+                                                         currentBatchKeyValues,
+                                                         currentVarKeyValues)
                 strFrom = ReplaceAllMacroWithValue(strFrom,
                                                    currentIndexKeyValues,
                                                    currentBatchKeyValues,
@@ -195,7 +193,7 @@ Friend Class Release
                     ' semicolon. For example "5551234;;5559876" yields three items, and the empty
                     ' middle one is skipped below. Every number receives all images. An exception
                     ' on one number skips the numbers after it.
-                    Dim arrToFaxNumbers As String() = strIndexKeyFields.Split(",;".ToCharArray())
+                    Dim arrToFaxNumbers As String() = strFaxNumbers.Split(",;".ToCharArray())
                     If arrToFaxNumbers IsNot Nothing And arrToFaxNumbers.Length > 0 Then
                         'Send the fax to the each FaxNumber
                         For Each faxnumber As String In arrToFaxNumbers
@@ -206,7 +204,7 @@ Friend Class Release
                         Next
                     End If
 
-                    lReturn = 0
+                    eReturnValue = kfxRel.KfxReturnValue.KFX_REL_SUCCESS
                 End If
             End If
         Catch ex As Exception
@@ -214,7 +212,7 @@ Friend Class Release
             Dim strError As String = String.Format(My.Resources.ERROR_UNEXPECTED_ERROR, ex.Message)
             m_oReleaseData.SendMessage(strError, 0, kfxRel.KfxInfoReturnValue.KFX_ERROR)
 
-            lReturn = kfxRel.KfxReturnValue.KFX_REL_INDEX_CONSISTENCY_CHECK_ERR
+            eReturnValue = kfxRel.KfxReturnValue.KFX_REL_INDEX_CONSISTENCY_CHECK_ERR
         Finally
             ' Cleanup runs on every path, including failures. The working folder is removed
             ' whenever it was created. ShutdownFax is called only if StartFax returned, and the
@@ -226,13 +224,12 @@ Friend Class Release
             End If
         End Try
 
-        Return CType(lReturn, kfxRel.KfxReturnValue)
+        Return eReturnValue
     End Function
 
     Public Sub InitializeFax()
         Try
-            Dim strVersion As String = String.Empty
-            strVersion = Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString()
+            Dim strVersion As String = Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString()
             WriteToEventLog("Initialize Fax, assembly version: " & strVersion,
                             "InitializeFax",
                             EventLogEntryType.Information,
@@ -288,8 +285,7 @@ Friend Class Release
     Private Function CreateReleaseWorkingFolder() As String
         'Creates the export working directory 
         Dim strReleasePath As String = GetRootWorkingFolder()
-        Dim strPathTemp As String = GeneralUtil.TAPCreateUniqueSubDir(strReleasePath)
-        Return strPathTemp
+        Return GeneralUtil.TAPCreateUniqueSubDir(strReleasePath)
     End Function
 
     ''' <summary>
@@ -337,8 +333,7 @@ Friend Class Release
                                                                             "CONNECTOR")
         m_oIConnector = ConnectorFactory.GetConnectorByName(strConnectorName)
         If m_oIConnector Is Nothing Then
-            Dim strError As String = My.Resources.ERROR_RETRIEVE_CONNECTOR
-            Throw New FacsimileException(strError)
+            Throw New FacsimileException(My.Resources.ERROR_RETRIEVE_CONNECTOR)
         End If
         ' Credentials are reset first so a missing value leaves them empty rather than holding an
         ' earlier value.
