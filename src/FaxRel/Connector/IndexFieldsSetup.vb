@@ -29,7 +29,7 @@ Friend Class IndexFieldsSetup
 
     Private m_oCtlLnkIndexFields As TAPLinks
 
-    Public Sub LoadTAPLinsRow()
+    Public Sub LoadTAPLinksRow()
         For Each i_oLink As Galtarix.ReleaseLib.Link In m_oSetupDataNet.ILinksNet
             For Each i_oTapLinkRow As TAPLinksRow In m_oCtlLnkIndexFields.Rows
                 ' Links match rows by exact destination ID; a stored link whose destination has no
@@ -47,7 +47,7 @@ Friend Class IndexFieldsSetup
     ''' Rows are rebuilt on every call in the order number, from, to, sender, subject. With no
     ''' connector selected, the current rows stay as they are.
     ''' </summary>
-    Public Sub ConstructTAPLinkRows(Optional ByVal bLoadFromKCDatabse As Boolean = False)
+    Public Sub ConstructTAPLinkRows(Optional ByVal bLoadFromKCDatabase As Boolean = False)
         Dim oFaxConnector As IConnector = m_frmSetup.ClsSetup.ClsFaxServerSetup.Connector
         If oFaxConnector Is Nothing Then
             Exit Sub
@@ -63,7 +63,7 @@ Friend Class IndexFieldsSetup
 
         Dim oDest As IDestination = New Destination()
 
-        With CType(oDest, IDestination)
+        With oDest
             .DisplayName = My.Resources.LBL_TAP_FAX_NUMBER_FIELD
             .ID = FaxDestination.c_IdFaxNumberField
             ' The fax number is the only required destination.
@@ -89,7 +89,7 @@ Friend Class IndexFieldsSetup
             'build new link rows
             oDest = New FaxDestination()
 
-            With CType(oDest, IDestination)
+            With oDest
                 .DisplayName = My.Resources.LBL_TAP_FAX_TO_FIELD
                 .ID = FaxDestination.c_IdToField
                 .Required = False
@@ -101,7 +101,7 @@ Friend Class IndexFieldsSetup
         'build new link rows
         oDest = New FaxDestination()
 
-        With CType(oDest, IDestination)
+        With oDest
             .DisplayName = My.Resources.LBL_TAP_FAX_SENDER
             .ID = FaxDestination.c_IdSenderField
             .Required = False
@@ -113,7 +113,7 @@ Friend Class IndexFieldsSetup
             'build new link rows
             oDest = New FaxDestination()
 
-            With CType(oDest, IDestination)
+            With oDest
                 .DisplayName = My.Resources.LBL_TAP_FAX_SUBJECT_FIELD
                 .ID = FaxDestination.c_IdSubjectField
                 .Required = False
@@ -124,8 +124,8 @@ Friend Class IndexFieldsSetup
 
         ' Stored links are applied only on the first build. A server change passes False, so the
         ' rebuilt rows start unmapped.
-        If (bLoadFromKCDatabse = True) Then
-            LoadTAPLinsRow()
+        If (bLoadFromKCDatabase = True) Then
+            LoadTAPLinksRow()
         End If
     End Sub
 

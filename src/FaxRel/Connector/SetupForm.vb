@@ -169,7 +169,6 @@ Partial Friend Class SetupForm
             faxServerSetup.Path = txtPath.Text.Trim()
             faxServerSetup.Username = txtUsername.Text.Trim()
             faxServerSetup.Password = txtPassword.Text.Trim()
-            faxServerSetup = Nothing
 
             'Verify all values are set and valid
             m_oSetup.Verify()
@@ -190,25 +189,22 @@ Partial Friend Class SetupForm
 
             AddAssignedVariablesOrIndexes(setupDataNet.ILinksNet)
 
-            setupDataNet = Nothing
-
             'verify user will use all document classed back index fields.
             result = VerifyIndexFieldsUsage()
 
         Catch ex As InvalidUsernameException
-            ' Tab 0 is the fax server page and tab 1 is the fields page, following the order in
-            ' which the pages are added to ctlTabSetup.
-            ctlTabSetup.SelectTab(0)
+            ' The tab indexes follow the order in which the pages are added to ctlTabSetup.
+            ctlTabSetup.SelectTab(Constants.TabPageIndexEnum.FaxServerTab)
             txtUsername.Focus()
             result = False
             message = ex.Message
         Catch ex As InvalidPathException
-            ctlTabSetup.SelectTab(0)
+            ctlTabSetup.SelectTab(Constants.TabPageIndexEnum.FaxServerTab)
             txtPath.Focus()
             result = False
             message = ex.Message
         Catch ex As RequiredAttributeMissingException
-            ctlTabSetup.SelectTab(1)
+            ctlTabSetup.SelectTab(Constants.TabPageIndexEnum.FaxSettingsTab)
             Dim row As TAPLinksRow = ctlLnkIndexFields.GetRowByID(ex.OffendingItemID)
             If row IsNot Nothing Then
                 row.Focus()
@@ -287,7 +283,7 @@ Partial Friend Class SetupForm
                         'Ignore those doc fields that have missing folder info
                         If String.IsNullOrEmpty(oIndexField.FolderClassName) = False Then
                             'WSS #2391: Check to see if field not used in Index Field template tab
-                            If IsIndexValueUsed(oIndexField.Name, CType(KfxLinkSourceType.KFX_LINK_SOURCE_IFLD, KfxLinkSourceType)) = False Then
+                            If IsIndexValueUsed(oIndexField.Name, KfxLinkSourceType.KFX_LINK_SOURCE_IFLD) = False Then
                                 ocollUnusedFields.Add(oIndexField.Name)
                             End If
                         End If
@@ -299,7 +295,7 @@ Partial Friend Class SetupForm
                         Dim oBatchField As IBatchField = CType(collEnumBatchFields.Current, IBatchField)
                         Using New ComDisposer(oBatchField)
                             'WSS #2391: Check to see if batch field not used in link constants ( CCS) tab
-                            If IsIndexValueUsed(oBatchField.Name, CType(KfxLinkSourceType.KFX_LINK_SOURCE_BATCH_FIELD, KfxLinkSourceType)) = False Then
+                            If IsIndexValueUsed(oBatchField.Name, KfxLinkSourceType.KFX_LINK_SOURCE_BATCH_FIELD) = False Then
                                 ocollUnusedBatchFields.Add(oBatchField.Name)
 
                             End If
@@ -322,7 +318,7 @@ Partial Friend Class SetupForm
 
             Dim arrDocumentClass As String() = oException.DocumentFields
             ' None means the document-field dialog was not shown.
-            Dim eded As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.None
+            Dim eDialogResult As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.None
 
             Dim strMsg As String
             Dim strPrefix As String = String.Format("{0}{1}- ", vbCrLf, vbTab)
@@ -332,7 +328,7 @@ Partial Friend Class SetupForm
 
                     Dim strDocs As String = String.Format("{0}{1}", My.Resources.MSG_WARNING_INDEXFIELDS_NOT_USED, strMsg)
 
-                    eded = MessageBox.Show(strDocs, _
+                    eDialogResult = MessageBox.Show(strDocs, _
                                            My.Resources.COMMON_SHORT_TITLE, _
                                            MessageBoxButtons.OKCancel, _
                                            MessageBoxIcon.Information)
@@ -341,7 +337,7 @@ Partial Friend Class SetupForm
 
             ' The batch-field dialog appears only when no document-field dialog was shown or the
             ' user chose OK in it.
-            If eded = DialogResult.None Or eded = DialogResult.OK Then
+            If eDialogResult = DialogResult.None Or eDialogResult = DialogResult.OK Then
                 Dim arrBatchClass As String() = oException.BatchFields
                 If (arrBatchClass IsNot Nothing) Then
                     If (arrBatchClass.Length > 0) Then
@@ -349,7 +345,7 @@ Partial Friend Class SetupForm
 
                         Dim strBatchs As String = String.Format("{0}{1}", My.Resources.MSG_WARNING_BATCHFIELDS_NOT_USED, strMsg)
 
-                        eded = MessageBox.Show(strBatchs, _
+                        eDialogResult = MessageBox.Show(strBatchs, _
                                                My.Resources.COMMON_SHORT_TITLE, _
                                                MessageBoxButtons.OKCancel, _
                                                MessageBoxIcon.Information)
@@ -360,7 +356,7 @@ Partial Friend Class SetupForm
 
             ' Only Cancel in either dialog stops the save. OK, or no dialog at all, lets it go
             ' ahead.
-            If eded = DialogResult.Cancel Then
+            If eDialogResult = DialogResult.Cancel Then
                 Return False
             Else
                 Return True
@@ -378,17 +374,12 @@ Partial Friend Class SetupForm
     ''' example, a constant row whose text embeds an index field's macro counts as using that field.
     ''' </summary>
     Private Function IsIndexValueUsed(ByVal strName As String, ByVal eIndexFieldType As KfxLinkSourceType) As Boolean
-        Dim setupDataRelease As IReleaseSetupDataNet = m_oSetup.SetupDataNet
         Dim strMacroName As String = MacroBuilder.BuildMacroName(strName, eIndexFieldType)
 
         Using oRowEnum As IEnumerator(Of TAPLinksRow) = ctlLnkIndexFields.Rows.GetEnumerator
             Dim row As TAPLinksRow
             While oRowEnum.MoveNext
                 row = oRowEnum.Current
-                Dim destinationDisplayName As String = row.Destination.DisplayName
-                Dim formattedDisplayName As String = row.Destination.FormattedDisplayName
-                Dim sourceText As String = row.Source.Text
-                Dim sourceDisplayText As String = row.Source.DisplayText
                 Dim rowSourceText As String = row.SourceText
 
                 Select Case row.Source.SourceType
@@ -419,7 +410,6 @@ Partial Friend Class SetupForm
 
             End While
         End Using
-        setupDataRelease = Nothing
         Return False
 
     End Function
@@ -460,15 +450,15 @@ Partial Friend Class SetupForm
         ' Takes a snapshot of the grid rows so the loops below scan plain LinkRow values instead
         ' of the control's rows.
         Dim linkerList As New List(Of LinkRow)()
-        Using ccisList As IEnumerator(Of TAPLinksRow) = ctlLnkIndexFields.Rows.GetEnumerator
-            While ccisList.MoveNext
-                Dim cci As TAPLinksRow = ccisList.Current
-                linkerList.Add(New LinkRow(cci.Source.Text, cci.Source.SourceType, cci.Destination.ID))
+        Using rows As IEnumerator(Of TAPLinksRow) = ctlLnkIndexFields.Rows.GetEnumerator
+            While rows.MoveNext
+                Dim row As TAPLinksRow = rows.Current
+                linkerList.Add(New LinkRow(row.Source.Text, row.Source.SourceType, row.Destination.ID))
             End While
         End Using
 
         'Find all the Batch Variables that are currently used, and add them back in
-        Dim oCCI As LinkRow = Nothing
+        Dim oLinkRow As LinkRow = Nothing
         Dim oListEnum As List(Of LinkRow).Enumerator = Nothing
         Dim batchVariableNames As BatchVariableNamesAdapter = CType(m_oSetup.SetupDataNet.BatchVariableNames, BatchVariableNamesAdapter)
         For Each variableName As String In batchVariableNames
@@ -479,10 +469,10 @@ Partial Friend Class SetupForm
 
             oListEnum = linkerList.GetEnumerator
             While oListEnum.MoveNext
-                oCCI = oListEnum.Current
+                oLinkRow = oListEnum.Current
                 ' Rows without source text are skipped. The match is a substring search, so a
                 ' macro embedded in longer constant text also counts.
-                If (Not oCCI.Text Is Nothing) AndAlso (oCCI.Text.IndexOf(strMacroName) >= 0) Then
+                If (Not oLinkRow.Text Is Nothing) AndAlso (oLinkRow.Text.IndexOf(strMacroName) >= 0) Then
                     ' Removing before adding keeps one link per macro name, even when several rows
                     ' use the same field. The macro name is passed as the link's destination.
                     oLinksNet.Remove(strMacroName)
@@ -500,8 +490,8 @@ Partial Friend Class SetupForm
                     Dim strMacroName As String = MacroBuilder.BuildMacroName(currentField.Name, KfxLinkSourceType.KFX_LINK_SOURCE_IFLD)
                     oListEnum = linkerList.GetEnumerator
                     While oListEnum.MoveNext
-                        oCCI = oListEnum.Current
-                        If (Not oCCI.Text Is Nothing) AndAlso (oCCI.Text.IndexOf(strMacroName) >= 0) Then
+                        oLinkRow = oListEnum.Current
+                        If (Not oLinkRow.Text Is Nothing) AndAlso (oLinkRow.Text.IndexOf(strMacroName) >= 0) Then
                             oLinksNet.Remove(strMacroName)
                             oLinksNet.Add(currentField.Name, KfxLinkSourceType.KFX_LINK_SOURCE_IFLD, strMacroName)
                         End If
@@ -518,8 +508,8 @@ Partial Friend Class SetupForm
                     Dim strMacroName As String = MacroBuilder.BuildMacroName(currentField.Name, KfxLinkSourceType.KFX_LINK_SOURCE_BATCH_FIELD)
                     oListEnum = linkerList.GetEnumerator
                     While oListEnum.MoveNext
-                        oCCI = oListEnum.Current
-                        If (Not oCCI.Text Is Nothing) AndAlso (oCCI.Text.IndexOf(strMacroName) >= 0) Then
+                        oLinkRow = oListEnum.Current
+                        If (Not oLinkRow.Text Is Nothing) AndAlso (oLinkRow.Text.IndexOf(strMacroName) >= 0) Then
                             oLinksNet.Remove(strMacroName)
                             oLinksNet.Add(currentField.Name, KfxLinkSourceType.KFX_LINK_SOURCE_BATCH_FIELD, strMacroName)
                         End If
@@ -534,7 +524,7 @@ Partial Friend Class SetupForm
     ''' Each stored link fills the first row with the same destination ID, setting the source type
     ''' before the text. Links whose destination has no row for the current connector are ignored.
     ''' </summary>
-    Private Sub LoadTAPLinsRow()
+    Private Sub LoadTAPLinksRow()
         'Load the stored links from KC database into the link rows
         Dim oLink As ILink
         For Each oLink In m_oSetup.SetupDataNet.ILinksNet
@@ -553,10 +543,10 @@ Partial Friend Class SetupForm
 
     ''' <summary>
     ''' Rebuilds the grid for the selected connector, with rows in the order they are added, and
-    ''' returns at once when nothing is selected. Without bLoadFromKCDatabse the rows start empty,
+    ''' returns at once when nothing is selected. Without bLoadFromKCDatabase the rows start empty,
     ''' so changing the fax server drops the previous mappings on screen.
     ''' </summary>
-    Private Sub ConstructTAPLinkRows(Optional ByVal bLoadFromKCDatabse As Boolean = False)
+    Private Sub ConstructTAPLinkRows(Optional ByVal bLoadFromKCDatabase As Boolean = False)
         Dim oConnector As IConnector
         Dim oDestination As IDestination
         oConnector = GetCurrentConnectorFromComboBox()
@@ -690,8 +680,8 @@ Partial Friend Class SetupForm
             ctlLnkIndexFields.AddRow(oDestination, String.Empty, True)
         End If
 
-        If bLoadFromKCDatabse Then
-            LoadTAPLinsRow()
+        If bLoadFromKCDatabase Then
+            LoadTAPLinksRow()
         End If
 #If DEBUG Then
         Trace.WriteLine("Leaving: SetupForm.ConstructTAPLinkRows")
@@ -783,12 +773,12 @@ Partial Friend Class SetupForm
             If (eKeyCode = System.Windows.Forms.Keys.Tab) Then
                 ' Ctrl+Tab moves to the next tab and wraps from the last tab to the first.
                 ' Ctrl+Shift+Tab moves back and wraps from the first tab to the last.
-                If (intShift = 2) Then
+                If (intShift = ShiftConstants.CtrlMask) Then
                     changeAbsolute = ctlTabSetup.SelectedIndex + 1
                     If changeAbsolute = itemCount Then
                         changeAbsolute = 0
                     End If
-                ElseIf (intShift = 3) Then
+                ElseIf (intShift = (ShiftConstants.CtrlMask Or ShiftConstants.ShiftMask)) Then
                     changeAbsolute = ctlTabSetup.SelectedIndex - 1
                     If changeAbsolute < 0 Then
                         changeAbsolute = itemCount - 1
@@ -869,10 +859,10 @@ Partial Friend Class SetupForm
             ' DeInitializeFax pairs with InitializeFax in SetupForm_Shown and runs only when the
             ' close is not cancelled.
             If Not e.Cancel Then
-                Dim itfe As System.Collections.IEnumerator = cboFaxServer.Items.GetEnumerator()
-                While itfe.MoveNext()
-                    Dim itf As IConnector = DirectCast(itfe.Current, IConnector)
-                    itf.DeInitializeFax()
+                Dim oConnectorEnum As System.Collections.IEnumerator = cboFaxServer.Items.GetEnumerator()
+                While oConnectorEnum.MoveNext()
+                    Dim oConnector As IConnector = DirectCast(oConnectorEnum.Current, IConnector)
+                    oConnector.DeInitializeFax()
                 End While
             End If
         Catch fex As FacsimileException
@@ -1055,15 +1045,14 @@ Partial Friend Class SetupForm
                     strErrorMessage = My.Resources.MSG_ERROR_SERVICE_PROBLEM
                 End If
             ElseIf ("CAPTARIS_RIGHTFAX_FAX".Equals(connector.InternalName)) Then
-                Dim errorCode2 As Integer = ex.ErrorCode
 #If DEBUG Then
                 Trace.Write("Error Code: ")
-                Trace.WriteLine(errorCode2.ToString("X"))
+                Trace.WriteLine(errorCode.ToString("X"))
 #End If
                 'Username and Password failed
-                If (errorCode2 = &H22F0250D) Then
+                If (errorCode = &H22F0250D) Then
                     strErrorMessage = My.Resources.MSG_ERROR_NETWORK_OR_CREDENTIAL_PROBLEM
-                ElseIf (errorCode2 = &H2010250D) Then
+                ElseIf (errorCode = &H2010250D) Then
                     strErrorMessage = My.Resources.MSG_ERROR_INVALID_HOST_IP
                 Else
                     ' An unrecognised code wraps the exception's message in
@@ -1073,13 +1062,12 @@ Partial Friend Class SetupForm
 
 
             ElseIf ("BISCOM_FAXCOM_FAX".Equals(connector.InternalName)) Then
-                Dim errorCode3 As Integer = ex.ErrorCode
 #If DEBUG Then
                 Trace.Write("Error Code: ")
-                Trace.WriteLine(errorCode3.ToString("X"))
+                Trace.WriteLine(errorCode.ToString("X"))
 #End If
                 'Username and Password failed
-                If (errorCode3 = &H22F0270E) Then
+                If (errorCode = &H22F0270E) Then
                     strErrorMessage = My.Resources.MSG_ERROR_NETWORK_HOST_CREDS_OR_SERVER_PROBLEM
                 Else
                     strErrorMessage = String.Format(My.Resources.MSG_ERROR_CONNECT_UNEXPECTED_ERROR, strErrorMessage)
@@ -1119,10 +1107,10 @@ Partial Friend Class SetupForm
 
 
     Private Sub cmdHelp_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdHelp.Click
-        ' Tabs 0 and 1 open their own pages; any other index opens the welcome page.
-        If ctlTabSetup.SelectedIndex = 0 Then
+        ' The two tabs open their own pages; any other index opens the welcome page.
+        If ctlTabSetup.SelectedIndex = Constants.TabPageIndexEnum.FaxServerTab Then
             Process.Start(GeneralUtil.GetHelpFilePath("KCECFax_help\KECFax\KECFax_help\c_faxxerverstab.html"))
-        ElseIf ctlTabSetup.SelectedIndex = 1 Then
+        ElseIf ctlTabSetup.SelectedIndex = Constants.TabPageIndexEnum.FaxSettingsTab Then
             Process.Start(GeneralUtil.GetHelpFilePath("KCECFax_help\KECFax\KECFax_help\c_faxsettingstab.html"))
         Else
             Process.Start(GeneralUtil.GetHelpFilePath("KCECFax_help\KECFax\KECFax_help\c_welcome.html"))
@@ -1141,9 +1129,9 @@ Partial Friend Class SetupForm
     End Sub
 
     Private Sub ctlTabSetup_HelpRequested(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles ctlTabSetup.HelpRequested
-        If ctlTabSetup.SelectedIndex = 0 Then
+        If ctlTabSetup.SelectedIndex = Constants.TabPageIndexEnum.FaxServerTab Then
             Help.ShowHelp(Me, m_strHelpPath, HelpNavigator.Topic, "Fax_Server_Tab.htm")
-        ElseIf ctlTabSetup.SelectedIndex = 1 Then
+        ElseIf ctlTabSetup.SelectedIndex = Constants.TabPageIndexEnum.FaxSettingsTab Then
             Help.ShowHelp(Me, m_strHelpPath, HelpNavigator.Topic, "Fax_Settings_Tab.htm")
         End If
 
