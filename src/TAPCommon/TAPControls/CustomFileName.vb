@@ -234,7 +234,7 @@ Namespace TAPCommon.TAPControls
 
 			With source
 				.Text = sourceText
-				.SourceType = -1
+				.SourceType = KfxLinkSourceType.KFX_LINK_SOURCE_NONE
 				.AscentDataType = Nothing
 			End With
 
@@ -507,12 +507,6 @@ Namespace TAPCommon.TAPControls
 				Return
 			End If
 
-			Dim SourceTextWidth As Integer
-			Dim destinationTextWidth As Integer
-
-			SourceTextWidth = (Me.RowWidth - Me._HORIZONTAL_SPACING) \ 2
-			destinationTextWidth = Me.RowWidth - SourceTextWidth - Me._HORIZONTAL_SPACING
-
 			AdjustRowWidth()
 		End Sub
 
@@ -523,8 +517,8 @@ Namespace TAPCommon.TAPControls
 			' Each child is converted to TAPLinksRow, so the panel must hold rows only.
 			If linksPanel IsNot Nothing AndAlso linksPanel.Controls.Count > 0 Then
 				For Each row As Control In linksPanel.Controls
-					Dim LvRow As TAPLinksRow = row
-					LvRow.Width = RowWidth
+					Dim tmpRow As TAPLinksRow = row
+					tmpRow.Width = RowWidth
 				Next
 			End If
 		End Sub
@@ -800,21 +794,21 @@ Namespace TAPCommon.TAPControls
 	Friend Class SourceTextBox
 		Inherits System.Windows.Forms.TextBox
 		Protected Overrides Function ProcessCmdKey(ByRef msg As System.Windows.Forms.Message, ByVal keyData As System.Windows.Forms.Keys) As Boolean
-			Dim cpTmpRow As TAPLinksRow
+			Dim tmpRow As TAPLinksRow
 			' Return and Escape are taken only while the row is editing a text constant. In any
 			' other state they go to the base TextBox, so a key that leaves edit mode cannot also
 			' trigger a second action.
 			If keyData = System.Windows.Forms.Keys.Return Then
 				' This box must be placed directly in a TAPLinksRow.
-				cpTmpRow = Me.Parent
-				If cpTmpRow.SourceTextState = TAPLinksRow.SourceTextBoxState.Editable Then
-					cpTmpRow.FinishTextConstantEdit()
+				tmpRow = Me.Parent
+				If tmpRow.SourceTextState = TAPLinksRow.SourceTextBoxState.Editable Then
+					tmpRow.FinishTextConstantEdit()
 					Return True
 				End If
 			ElseIf keyData = System.Windows.Forms.Keys.Escape Then
-				cpTmpRow = Me.Parent
-				If cpTmpRow.SourceTextState = TAPLinksRow.SourceTextBoxState.Editable Then
-					cpTmpRow.CancelTextConstantEdit()
+				tmpRow = Me.Parent
+				If tmpRow.SourceTextState = TAPLinksRow.SourceTextBoxState.Editable Then
+					tmpRow.CancelTextConstantEdit()
 					Return True
 				End If
 			End If

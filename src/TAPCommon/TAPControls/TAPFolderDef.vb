@@ -182,7 +182,7 @@ Namespace TAPCommon.TAPControls
                 highestLevelLeafNode = GetLeafNode()
 
                 ' Create the new node one level deeper than the current highest level node
-                newNodeKey = CInt(highestLevelLeafNode.Level + 1).ToString
+                newNodeKey = (highestLevelLeafNode.Level + 1).ToString
                 newNode = highestLevelLeafNode.Nodes.Add(newNodeKey, nodeText, 0)
 
             End If

@@ -238,7 +238,7 @@ Partial Friend Class TAPLinks
         Dim s As New Source()
         With s
             .Text = sourceText
-            .SourceType = CType(-1, KfxLinkSourceType)
+            .SourceType = KfxLinkSourceType.KFX_LINK_SOURCE_NONE
             .AscentDataType = 0
         End With
         AddRow(destination, s, SupportMultiMacro)
@@ -248,7 +248,7 @@ Partial Friend Class TAPLinks
         Dim s As New Source()
         With s
             .Text = sourceText
-            .SourceType = CType(-1, KfxLinkSourceType)
+            .SourceType = KfxLinkSourceType.KFX_LINK_SOURCE_NONE
             .AscentDataType = 0
         End With
         AddRow(destination, s, False)
@@ -391,7 +391,7 @@ Partial Friend Class TAPLinks
                 ' panel 100 high and rows 20 high, _rowHeight is 23, 4 rows fit, and the panel
                 ' becomes 4 * 23 - 3 = 89.
                 _rowHeight = linksPanel.Controls(0).Height + _VERTICAL_SPACING
-                Dim visibleRows As Integer = CInt(linksPanel.Height \ _rowHeight)
+                Dim visibleRows As Integer = linksPanel.Height \ _rowHeight
                 linksPanel.Height = visibleRows * _rowHeight - _VERTICAL_SPACING
                 linksPanel.Top = sourceHeadingTextBox.Bottom + _VERTICAL_SPACING
                 linksPanel.VerticalScroll.SmallChange = _rowHeight
@@ -413,8 +413,8 @@ Partial Friend Class TAPLinks
         If linksPanel IsNot Nothing Then
             ' The odd pixel goes to the source heading. A RowWidth of 344 gives 170 for
             ' destination and 171 for source.
-            Dim widthOfEachHeader As Integer = (CInt(RowWidth) - _HORIZONTAL_SPACING) \ 2
-            Dim headerWidth As Integer = CInt(RowWidth) - widthOfEachHeader - _HORIZONTAL_SPACING
+            Dim widthOfEachHeader As Integer = (RowWidth - _HORIZONTAL_SPACING) \ 2
+            Dim headerWidth As Integer = RowWidth - widthOfEachHeader - _HORIZONTAL_SPACING
             destinationHeadingTextBox.Width = widthOfEachHeader
             sourceHeadingTextBox.Width = headerWidth
             sourceHeadingTextBox.Left = destinationHeadingTextBox.Right + _HORIZONTAL_SPACING

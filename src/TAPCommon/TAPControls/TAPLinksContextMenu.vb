@@ -43,8 +43,7 @@ Namespace TAPCommon.TAPControls
             Me.Items.Add(_unlinkMenuItem)
 
             ' Build and add a separator
-            Dim seperator As New ToolStripSeparator()
-            Me.Items.Add(seperator)
+            Me.Items.Add(New ToolStripSeparator())
 
             ' Build and add the Document Index Fields menu item
             BuildDocIndexFieldsMenu()
@@ -65,7 +64,6 @@ Namespace TAPCommon.TAPControls
         End Sub
 
         Private Sub BuildAscentValuesMenu()
-            Dim ascentMenu As New ToolStripMenuItem()
             Dim ascentText As String = My.Resources.Res.MENU_ASCENT_CAPTURE_VALUES
             Dim ascentValuesMenuItem As New ToolStripMenuItem(ascentText, Nothing, New EventHandler(AddressOf ContextMenuItem_Click), ascentText)
             ' Unlike the other groups, this header is always added, even when there are no batch
@@ -102,7 +100,6 @@ Namespace TAPCommon.TAPControls
                     docFieldsMenuItem.DropDownItems.Add(item)
                 End If
             Next
-            indexFields = Nothing
         End Sub
 
         Private Sub BuildFolderIndexFieldsMenu()
@@ -136,7 +133,6 @@ Namespace TAPCommon.TAPControls
                     folderClassMenuItem.DropDownItems.Add(item)
                 End If
             Next
-            indexFields = Nothing
         End Sub
 
         Private Sub BuildBatchFieldsMenu()
@@ -154,7 +150,6 @@ Namespace TAPCommon.TAPControls
                 item.Tag = KfxLinkSourceType.KFX_REL_BATCHFIELD
                 batchFieldsMenuItem.DropDownItems.Add(item)
             Next
-            batchFields = Nothing
         End Sub
 
         ''' <summary>

@@ -302,8 +302,6 @@ Partial Friend Class TAPLinksRow
             Me._sourceTextBoxState = state
             Me._textEntered = False
             RaiseEvent sourceBeforeChange(Me)
-        Else
-            Dim st As New StackFrame(False)
         End If
     End Sub
 
