@@ -274,18 +274,14 @@ Namespace TAPCommon.TAPLib
 
         Private Shared Function FormatMessage(ByVal messageDescription As String) As String
 
-            Dim logMessage As String = "----> " & messageDescription
-
-            Return logMessage
+            Return "----> " & messageDescription
 
         End Function
 
         Private Shared Function FormatMessage(ByVal messageDescription As String, ByVal methodName As String) As String
 
             ' Now is turned into text with the current culture's date and time format.
-            Dim logMessage As String = Now & ", " & _releaseScriptName & ", " & methodName & ", " & messageDescription
-
-            Return logMessage
+            Return Now & ", " & _releaseScriptName & ", " & methodName & ", " & messageDescription
 
         End Function
 

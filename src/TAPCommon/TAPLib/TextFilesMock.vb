@@ -35,13 +35,11 @@ Namespace TAPCommon.TAPLib
         Public Sub Copy(Optional ByVal Directory As String = "") Implements Galtarix.TAPCommon.TAPLib.ITextFilesNet.Copy
             Dim filePathSource As String = String.Empty
             Dim filePathTarget As String = String.Empty
-            Dim fileNameIndex As Integer = 0
             Dim fileNameTarget As String = String.Empty
             For Each textItem As Galtarix.ReleaseLib.TextFile In _list
                 Dim textItemConcrete As TextFileMock = CType(textItem, TextFileMock)
                 If (System.IO.Directory.Exists(Directory)) Then
                     filePathSource = textItem.FileName
-                    fileNameIndex = filePathSource.LastIndexOf("\")
                     ' For example, DocumentID 255 with "C:\in\a.txt" gives "000000FF.txt". Items
                     ' that share a DocumentID and an extension overwrite each other.
                     fileNameTarget = PadFileName(Hex(textItemConcrete.DocumentID)) & GetFileExtension(textItem.FileName)
@@ -70,20 +68,20 @@ Namespace TAPCommon.TAPLib
 
         Public ReadOnly Property Item(ByVal Key As Object) As Galtarix.ReleaseLib.ITextFile
             Get
-                Dim image As Galtarix.ReleaseLib.ITextFile = FindByNameOrIndex(Key)
-                If (image Is Nothing) Then
+                Dim textFile As Galtarix.ReleaseLib.ITextFile = FindByNameOrIndex(Key)
+                If (textFile Is Nothing) Then
                     Throw New ArgumentException("Key not found in collection", "Key")
                 End If
-                Return image
+                Return textFile
             End Get
         End Property
 
         Public Sub Remove(ByVal Key As Object) Implements Galtarix.TAPCommon.TAPLib.ITextFilesNet.Remove
-            Dim image As Galtarix.ReleaseLib.ITextFile = FindByNameOrIndex(Key)
-            If (image Is Nothing) Then
+            Dim textFile As Galtarix.ReleaseLib.ITextFile = FindByNameOrIndex(Key)
+            If (textFile Is Nothing) Then
                 Throw New ArgumentException("Key not found in collection", "Key")
             End If
-            _list.Remove(image)
+            _list.Remove(textFile)
         End Sub
 
         Private Function GetFileExtension(ByVal fileName As String) As String

@@ -135,7 +135,7 @@ Namespace TAPCommon.TAPLib.Mockup
                         ' ID 26 gives Hex "1A" and "0000001A.pdf", and ID -1 gives "FFFFFFFF.pdf".
                         ' Every image in the loop therefore targets the same path, and with
                         ' overwrite on, the last one copied is what remains.
-                        filenameTarget = PadFileName(Hex(UniqueDocumentID).ToString()) & ".pdf"
+                        filenameTarget = PadFileName(Hex(UniqueDocumentID)) & ".pdf"
                         filePathTarget = pathName & "\" & filenameTarget
                         ' Records the directory on the image collection so tests can read back
                         ' where files went.
